@@ -74,7 +74,7 @@ errore:
     Public Sub RichiamaModelli()
         Try
             Dim RTMod As New ADODB.Recordset
-            Dim lR As GridEX.GridEXRow
+            Dim lR As GridEXRow
             Dim lFiltro As String = ""
 
             rptcListaModelli.ClearItems()
@@ -142,10 +142,10 @@ errore:
     ''' Adds one child row per declarant tax code under RWp. Under each of those it adds one
     ''' grandchild row per XML that has its own IDINVIOSINGOLO.
     ''' </summary>
-    Private Sub CompilaFigli(ByVal RWp As GridEX.GridEXRow, ByVal IDInvio As String, ByVal IDComunicazione As Long)
+    Private Sub CompilaFigli(ByVal RWp As GridEXRow, ByVal IDInvio As String, ByVal IDComunicazione As Long)
         Try
             Dim RTTest As New ADODB.Recordset
-            Dim newRow As GridEX.GridEXRow = Nothing
+            Dim newRow As GridEXRow = Nothing
             ' The hidden ListView is used only as a lookup set of tax codes already given a row.
             Dim itmListComu As New System.Windows.Forms.ListView
             itmListComu.View = View.Details
@@ -195,12 +195,12 @@ errore:
     ''' Adds one XML row under RWp and fills its status from the RICEVUTE record with the same
     ''' single-send id. If that record is missing, the status cells stay empty.
     ''' </summary>
-    Private Sub CompilaFigliXML(ByVal RWp As GridEX.GridEXRow, ByVal IDInvio As String, ByVal NOMEFILEXML As String, ByVal IDINVIOSINGOLO As String, ByVal mPROGRESSIVOINVIOZIP As Long, ByVal mPROGRESSIVOINVIO As Long, ByVal Annullamento As Boolean, ByVal Tipo As String, ByVal IDMODELLO As Long)
+    Private Sub CompilaFigliXML(ByVal RWp As GridEXRow, ByVal IDInvio As String, ByVal NOMEFILEXML As String, ByVal IDINVIOSINGOLO As String, ByVal mPROGRESSIVOINVIOZIP As Long, ByVal mPROGRESSIVOINVIO As Long, ByVal Annullamento As Boolean, ByVal Tipo As String, ByVal IDMODELLO As Long)
         Try
             Dim RT1 As New ADODB.Recordset
             Dim PathFirmati As String = PathAllegati & "\FileRicevute"
             Dim lPathCompletoFileRicevuta As String = ""
-            Dim newRow As GridEX.GridEXRow
+            Dim newRow As GridEXRow
 
             newRow = rptcListaModelli.AddItem(RWp, rptcListaModelli.RootTable.ChildTables(0).ChildTables(0))
             newRow.BeginEdit()
@@ -294,7 +294,7 @@ errore:
     ''' Fills the status cells of a top row for one IDINVIO, translating stored codes into readable
     ''' text.
     ''' </summary>
-    Private Sub CompilaStato(ByVal IDInvio As String, ByVal newRow As GridEX.GridEXRow)
+    Private Sub CompilaStato(ByVal IDInvio As String, ByVal newRow As GridEXRow)
         Try
             Dim PathFirmati As String = PathAllegati & "\FileRicevute"
             Dim lPathCompletoFileRicevuta As String = ""
@@ -559,7 +559,7 @@ errore:
     End Sub
 
     Private Sub rptcListaModelli_LinkClicked(ByVal sender As Object, ByVal e As Janus.Windows.GridEX.ColumnActionEventArgs) Handles rptcListaModelli.LinkClicked
-        Dim lR As GridEX.GridEXRow = rptcListaModelli.GetRow
+        Dim lR As GridEXRow = rptcListaModelli.GetRow
         If lR Is Nothing Then
             Exit Sub
         End If
@@ -638,7 +638,7 @@ errore:
 
                 ' Depth is found by climbing parents. If a grandparent exists, the clicked row is
                 ' an XML row; otherwise the clicked row is a top row.
-                Dim tmpr As GridEX.GridEXRow = lR.Parent
+                Dim tmpr As GridEXRow = lR.Parent
                 If Not tmpr Is Nothing Then
                     CODICECF = tmpr.Cells("codiceaz").Value
                     IDENTIFICATIVOSDI = tmpr.Cells("Dichiarante_CodiceFiscale").Value
@@ -716,12 +716,12 @@ errore:
             Me.Enabled = False
             Me.Cursor = Cursors.WaitCursor
 
-            Dim lR As GridEX.GridEXRow
-            Dim lRf As GridEX.GridEXRow
-            Dim lRfi As GridEX.GridEXRow
-            Dim arrCom() As GridEX.GridEXRow = rptcListaModelli.GetRows
-            Dim arrFat() As GridEX.GridEXRow
-            Dim arrRicevute() As GridEX.GridEXRow
+            Dim lR As GridEXRow
+            Dim lRf As GridEXRow
+            Dim lRfi As GridEXRow
+            Dim arrCom() As GridEXRow = rptcListaModelli.GetRows
+            Dim arrFat() As GridEXRow
+            Dim arrRicevute() As GridEXRow
 
             For xx As Integer = 0 To arrCom.Length - 1
                 lR = arrCom(xx)
@@ -794,9 +794,9 @@ errore:
     ''' chooses. Any row level may be selected.
     ''' </summary>
     Public Sub EsportaFilexml()
-        Dim lR As GridEX.GridEXRow = rptcListaModelli.GetRow
+        Dim lR As GridEXRow = rptcListaModelli.GetRow
 
-        Dim lrAnnullamento As GridEX.GridEXRow = Nothing
+        Dim lrAnnullamento As GridEXRow = Nothing
         Dim lNomeFileZip As String = ""
         Dim RTFatture As New ADODB.Recordset
 
