@@ -121,20 +121,4 @@ Public Module basModulo
         Throw New NotImplementedException("issue [C]")
     End Function
 
-    Public Function RestituisciEsito(ByVal PathFileRicevuta As String) As String
-        Throw New NotImplementedException("issue [D]")
-    End Function
-
-    Public Sub ScaricaEsitoSdi(ByVal IdInvio As Object, ByVal ProgressivoInvioZip As Object, ByVal Messaggio As Boolean)
-        Throw New NotImplementedException("issue [D]")
-    End Sub
-
-    Public Sub ScaricaEsitoSdiTest(ByVal IdInvio As Object, ByVal ProgressivoInvioZip As Object, ByVal Messaggio As Boolean)
-        Throw New NotImplementedException("issue [D]")
-    End Sub
-
-    Public Sub AttivaAnteprima(ByVal PathFile As String)
-        Throw New NotImplementedException("issue [D]")
-    End Sub
-
 End Module
