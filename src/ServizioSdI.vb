@@ -69,10 +69,9 @@ Public Module basEsiti
 
     ''' <summary>
     ''' Asks the outcome of IdInvio, writes or replaces its RICEVUTE row and saves the receipt, if
-    ''' any, in PathAllegati\FileRicevute. Rows without an IdInvio (never sent) are skipped.
+    ''' any, in PathAllegati\FileRicevute.
     ''' </summary>
     Private Sub ScaricaEsito(ByVal Test As Boolean, ByVal IdInvio As Object, ByVal Messaggio As Boolean)
-        If IsDBNull(IdInvio) OrElse Len(IdInvio) = 0 Then Exit Sub
         Try
             Dim Risposta As RispostaEsito = ApriServizioSdI(Test).Esito(CStr(IdInvio))
             Dim NomeFileRicevuta As String = "" & Risposta.NomeFileRicevuta
