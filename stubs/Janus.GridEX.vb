@@ -483,7 +483,6 @@ Namespace Janus.Windows.GridEX
             Vista.AllowUserToResizeRows = False
             Vista.RowHeadersVisible = False
             Vista.MultiSelect = False
-            Vista.EditMode = DataGridViewEditMode.EditOnEnter
             Vista.BackgroundColor = SystemColors.Window
             Controls.Add(Vista)
         End Sub
@@ -726,49 +725,52 @@ Namespace Janus.Windows.GridEX
             Next
         End Sub
 
-        ''' <summary>Fills the DataGridView again from the rows, keeping the current cell.</summary>
+        ''' <summary>
+        ''' Shows the rows again: grid rows are reused and only added or removed at the end, so the
+        ''' current cell stays where it is (clearing the rows upsets Mono's DataGridView). An edit still
+        ''' open is closed without being written: the rows' values are shown.
+        ''' </summary>
         Private Sub Mostra()
             mMostrando = True
             Try
-                Dim Corrente As Point = If(Vista.CurrentCell Is Nothing, New Point(-1, -1), Vista.CurrentCellAddress)
-                Vista.Rows.Clear()
+                Vista.EndEdit()
+                Dim Righe As List(Of GridEXRow) = Elenco()
+                While Vista.Rows.Count > Righe.Count
+                    Dim Ultima As Integer = Vista.Rows.Count - 1
+                    If Ultima > 0 AndAlso Vista.CurrentCell IsNot Nothing AndAlso Vista.CurrentCell.RowIndex = Ultima Then Vista.CurrentCell = Vista(Vista.CurrentCell.ColumnIndex, Ultima - 1)
+                    Vista.Rows.RemoveAt(Ultima)
+                End While
+                If Vista.Rows.Count < Righe.Count Then Vista.Rows.Add(Righe.Count - Vista.Rows.Count)
+                Dim Liste As Object()() = New Object(mColonne.Count - 1)() {}
                 For I As Integer = 0 To mColonne.Count - 1
-                    If mColonne(I).Tipo = TipoColonna.DropDown Then
-                        Dim Combo As DataGridViewComboBoxColumn = CType(Vista.Columns(I + 1), DataGridViewComboBoxColumn)
-                        Dim Lista As GridEXDropDown = mDropDowns(mColonne(I).DropDown)
-                        Combo.Items.Clear()
-                        If Lista IsNot Nothing Then Combo.Items.AddRange(Lista.Voci.ToArray)
-                    End If
+                    Dim Lista As GridEXDropDown = mDropDowns(If(mColonne(I).DropDown, ""))
+                    If Lista IsNot Nothing Then Liste(I) = Lista.Voci.ToArray
                 Next
-                Dim Nuove As New List(Of DataGridViewRow)
-                For Each Riga As GridEXRow In Elenco()
+                For R As Integer = 0 To Righe.Count - 1
+                    Dim Riga As GridEXRow = Righe(R)
+                    Dim Mostrata As DataGridViewRow = Vista.Rows(R)
                     RaiseEvent FormattingRow(Me, New RowLoadEventArgs(Riga))
-                    Dim Nuova As New DataGridViewRow
-                    Nuova.CreateCells(Vista)
-                    Nuova.Tag = Riga
-                    If Riga.Livello > 0 Then Nuova.Cells(0).Value = New String(" "c, 3 * (Riga.Livello - 1)) & "└"
+                    Mostrata.Tag = Riga
+                    Mostrata.Cells(0).Value = If(Riga.Livello > 0, New String(" "c, 3 * (Riga.Livello - 1)) & "└", "")
                     For I As Integer = 0 To mColonne.Count - 1
                         Dim Cella As GridEXCell = Riga.Cells(mColonne(I).Key)
-                        Dim Mostrata As DataGridViewCell = Nuova.Cells(I + 1)
-                        If Cella Is Nothing Then
-                            Mostrata.ReadOnly = True
-                            Continue For
+                        Dim Casella As DataGridViewCell = Mostrata.Cells(I + 1)
+                        Dim Valore As Object = If(Cella Is Nothing, Nothing, Cella.Value)
+                        Dim Colore As Color = If(Cella Is Nothing OrElse Cella.FormatStyle Is Nothing, Color.Empty, Cella.FormatStyle.ForeColor)
+                        If Not Vista.Columns(I + 1).ReadOnly Then Casella.ReadOnly = Cella Is Nothing
+                        If TypeOf Casella Is DataGridViewComboBoxCell Then
+                            Dim Combo As DataGridViewComboBoxCell = CType(Casella, DataGridViewComboBoxCell)
+                            Combo.Items.Clear()
+                            If Liste(I) IsNot Nothing Then Combo.Items.AddRange(Liste(I))
+                            If Valore IsNot Nothing AndAlso Not Combo.Items.Contains(Valore) Then Combo.Items.Add(Valore)
                         End If
-                        Dim Combo As DataGridViewComboBoxCell = TryCast(Mostrata, DataGridViewComboBoxCell)
-                        If Combo IsNot Nothing AndAlso Cella.Value IsNot Nothing AndAlso Not Combo.Items.Contains(Cella.Value) Then Combo.Items.Add(Cella.Value)
-                        Mostrata.Value = Cella.Value
-                        If Cella.FormatStyle IsNot Nothing AndAlso Not Cella.FormatStyle.ForeColor.IsEmpty Then
-                            Mostrata.Style.ForeColor = Cella.FormatStyle.ForeColor
-                            If TypeOf Mostrata Is DataGridViewLinkCell Then CType(Mostrata, DataGridViewLinkCell).LinkColor = Cella.FormatStyle.ForeColor
+                        If TypeOf Casella Is DataGridViewLinkCell Then
+                            CType(Casella, DataGridViewLinkCell).LinkColor = If(Colore.IsEmpty, CType(Vista.Columns(I + 1), DataGridViewLinkColumn).LinkColor, Colore)
                         End If
+                        Casella.Value = Valore
+                        Casella.Style.ForeColor = Colore
                     Next
-                    Nuove.Add(Nuova)
                 Next
-                Vista.Rows.AddRange(Nuove.ToArray)
-                If Corrente.Y >= 0 AndAlso Vista.Rows.Count > 0 Then
-                    Dim Colonna As Integer = If(Corrente.X >= 0 AndAlso Vista.Columns(Corrente.X).Visible, Corrente.X, IndiceVista(Nothing))
-                    Vista.CurrentCell = Vista.Rows(Math.Min(Corrente.Y, Vista.Rows.Count - 1)).Cells(Colonna)
-                End If
                 mVistaValida = True
             Finally
                 mMostrando = False
@@ -829,13 +831,6 @@ Namespace Janus.Windows.GridEX
             End If
         End Sub
 
-        Private Sub Vista_CellParsing(ByVal sender As Object, ByVal e As DataGridViewCellParsingEventArgs) Handles Vista.CellParsing
-            If e.ColumnIndex > 0 AndAlso mColonne(e.ColumnIndex - 1).Tipo = TipoColonna.Number Then
-                e.Value = If(IsNumeric(e.Value), CDec(e.Value), 0D)
-                e.ParsingApplied = True
-            End If
-        End Sub
-
         ''' <summary>
         ''' An edit writes the row's cell and raises CellUpdated; a pick in a drop-down cell also
         ''' makes the picked row the list's selected item and raises DropDownHide first.
@@ -845,6 +840,7 @@ Namespace Janus.Windows.GridEX
             Dim Cella As GridEXCell = CellaA(e.RowIndex, e.ColumnIndex)
             If Cella Is Nothing Then Return
             Dim Valore As Object = Vista(e.ColumnIndex, e.RowIndex).Value
+            If Cella.Column.Tipo = TipoColonna.Number Then Valore = If(IsNumeric(Valore), CDec(Valore), 0D)
             Cella.ImpostaValore(Valore)
             Dim Colonna As GridEXColumn = Cella.Column
             If Colonna.Tipo = TipoColonna.DropDown AndAlso mDropDowns(Colonna.DropDown) IsNot Nothing Then
