@@ -702,7 +702,7 @@ Namespace Janus.Windows.GridEX
                     Case TipoColonna.DropDown
                         Nuova = New DataGridViewComboBoxColumn
                     Case TipoColonna.Link
-                        Nuova = New DataGridViewLinkColumn With {.ReadOnly = True, .TrackVisitedState = False}
+                        Nuova = New DataGridViewLinkColumn With {.ReadOnly = True}
                     Case Else
                         Nuova = New DataGridViewTextBoxColumn
                 End Select
@@ -751,7 +751,7 @@ Namespace Janus.Windows.GridEX
                     Dim Mostrata As DataGridViewRow = Vista.Rows(R)
                     RaiseEvent FormattingRow(Me, New RowLoadEventArgs(Riga))
                     Mostrata.Tag = Riga
-                    Mostrata.Cells(0).Value = If(Riga.Livello > 0, New String(" "c, 3 * (Riga.Livello - 1)) & "└", "")
+                    Mostrata.Cells(0).Value = If(Riga.Livello > 0, New String(ChrW(160), 3 * (Riga.Livello - 1)) & "└", "")
                     For I As Integer = 0 To mColonne.Count - 1
                         Dim Cella As GridEXCell = Riga.Cells(mColonne(I).Key)
                         Dim Casella As DataGridViewCell = Mostrata.Cells(I + 1)
