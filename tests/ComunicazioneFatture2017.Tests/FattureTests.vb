@@ -133,6 +133,7 @@ Public Class FattureTests
         ' The closing message is answered as soon as it shows.
         Dim Risposta As New Timer With {.Interval = 200, .Enabled = True}
         AddHandler Risposta.Tick, Sub() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Text = "Controllo:")?.Close()
+        Fattura.TabPageAnn.Selected = True
         Fattura.cmdRettifica.PerformClick()
         Risposta.Dispose()
 
