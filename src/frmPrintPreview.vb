@@ -1,32 +1,50 @@
+Imports System.Drawing.Printing
+
 ''' <summary>
-''' Shows the pages of a print document in a PrintPreviewControl, with buttons to page through
-''' them and to print.
+''' Shows the pages of a print document, one under the other, each drawn by the document on an
+''' image of the page's size (landscape pages too).
 ''' </summary>
 Public Class frmPrintPreview
     Inherits System.Windows.Forms.Form
 
-    Private ReadOnly Anteprima As New PrintPreviewControl With {.Dock = DockStyle.Fill, .UseAntiAlias = True}
+    Private ReadOnly Pagine As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .AutoScroll = True, .FlowDirection = FlowDirection.TopDown, .WrapContents = False, .BackColor = Color.Gray}
 
     Public Sub New()
-        Dim Barra As New ToolStrip
-        Barra.Items.Add("Stampa...", Nothing, AddressOf Stampa_Click)
-        Barra.Items.Add("< Pagina precedente", Nothing, Sub() If Anteprima.StartPage > 0 Then Anteprima.StartPage -= 1)
-        Barra.Items.Add("Pagina successiva >", Nothing, Sub() Anteprima.StartPage += 1)
         Size = New Size(1000, 750)
         StartPosition = FormStartPosition.CenterParent
-        Controls.Add(Anteprima)
-        Controls.Add(Barra)
+        Controls.Add(Pagine)
     End Sub
 
     Public Overloads Sub Show(ByVal document As Janus.Windows.GridEX.GridEXPrintDocument, ByVal owner As System.Windows.Forms.Form, ByVal title As String)
         Text = title
-        Anteprima.Document = document
+        Dim Disegno As New PagineSuImmagini
+        document.PrintController = Disegno
+        document.Print()
+        For Each Pagina As Bitmap In Disegno.Immagini
+            Pagine.Controls.Add(New PictureBox With {.Image = Pagina, .SizeMode = PictureBoxSizeMode.AutoSize, .Margin = New Padding(10)})
+        Next
         Show(owner)
     End Sub
 
-    Private Sub Stampa_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Using Dialogo As New PrintDialog With {.Document = Anteprima.Document}
-            If Dialogo.ShowDialog(Me) = DialogResult.OK Then Anteprima.Document.Print()
-        End Using
-    End Sub
+    ''' <summary>Gives the document one white image a page to draw on.</summary>
+    Private Class PagineSuImmagini
+        Inherits PrintController
+
+        Public ReadOnly Immagini As New List(Of Bitmap)
+
+        Public Overrides Function OnStartPage(ByVal document As PrintDocument, ByVal e As PrintPageEventArgs) As Graphics
+            ' Mono gives the paper's portrait size even for a landscape page.
+            Dim Misura As Size = e.PageBounds.Size
+            If e.PageSettings.Landscape AndAlso Misura.Width < Misura.Height Then Misura = New Size(Misura.Height, Misura.Width)
+            Dim Pagina As New Bitmap(Misura.Width, Misura.Height)
+            Immagini.Add(Pagina)
+            Dim G As Graphics = Graphics.FromImage(Pagina)
+            G.Clear(Color.White)
+            Return G
+        End Function
+
+        Public Overrides Sub OnEndPage(ByVal document As PrintDocument, ByVal e As PrintPageEventArgs)
+            e.Graphics.Dispose()
+        End Sub
+    End Class
 End Class
