@@ -51,6 +51,7 @@ Partial Class frmModello
         'rptcListaFatture
         '
         Me.rptcListaFatture.AllowColumnDrag = False
+        Me.rptcListaFatture.AllowEdit = Janus.Windows.GridEX.InheritableBoolean.[False]
         Me.rptcListaFatture.AlternatingColors = True
         Me.rptcListaFatture.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _

@@ -32,6 +32,7 @@ Namespace Janus.Windows.GridEX
     End Enum
     Public Enum InheritableBoolean
         [True]
+        [False]
     End Enum
     Public Enum BoundMode
         Bound
@@ -488,7 +489,15 @@ Namespace Janus.Windows.GridEX
         End Sub
 
         Public Property AllowDelete As InheritableBoolean
+        ''' <summary>False makes the cells read-only (links still work).</summary>
         Public Property AllowEdit As InheritableBoolean
+            Get
+                Return If(Vista.ReadOnly, InheritableBoolean.False, InheritableBoolean.True)
+            End Get
+            Set(ByVal value As InheritableBoolean)
+                Vista.ReadOnly = (value = InheritableBoolean.False)
+            End Set
+        End Property
         Public Property AllowColumnDrag As Boolean
         Public Property AlternatingColors As Boolean
         Public Property BoundMode As BoundMode
