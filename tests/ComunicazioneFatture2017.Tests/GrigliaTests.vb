@@ -1,0 +1,69 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>The grids as the forms use them: the submissions list and the VAT lines of an invoice.</summary>
+<Collection("Globali")>
+Public Class GrigliaTests
+    Inherits BaseDatiTest
+
+    <Fact>
+    Public Sub RichiamaModelli_MostraInvioDichiaranteEXmlConITestiDegliEsiti()
+        For Each Sql As String In {"INSERT INTO AZIENDE (CODICEAZ, CFTRASMITTENTE) VALUES ('AZ1', 'RSSMRA80A01H501U'), ('AZ2', 'VRDLGU70B02F205X')",
+                                   "INSERT INTO FILECREATI (IDMODELLO, TIPO, IDCODICE, CODICEAZ, Dichiarante_CodiceFiscale, DENOMINAZIONE, NOMEFILEXML, NOMEFILEZIP, PROGRESSIVOINVIO, IDINVIO, IDINVIOSINGOLO, ERROREINVIO, PROGRESSIVOINVIOZIP) VALUES " &
+                                   "(1, 'DTE', 'RSSMRA80A01H501U', 'AZ1', 'RSSMRA80A01H501U', 'Alfa srl', 'a1.xml', 'a.zip', 1, '10', '11', 'EI04', 1), " &
+                                   "(2, 'DTR', 'RSSMRA80A01H501U', 'AZ1', 'RSSMRA80A01H501U', 'Alfa srl', 'a2.xml', 'a.zip', 2, '10', '12', 'EI04', 1), " &
+                                   "(3, 'DTE', 'VRDLGU70B02F205X', 'AZ2', 'VRDLGU70B02F205X', 'Beta spa', 'b1.xml', 'b.zip', 1, '20', '21', '', 1)",
+                                   "INSERT INTO RICEVUTE (IDINVIO, RICEVUTAESITO, RICEVUTAERRORE) VALUES ('10', 'SF02', 'EE02'), ('11', 'SF03', '')"}
+            Base.Execute(Sql)
+        Next
+        Using Invii As New frmGestioneInvii
+            Invii.Show()
+            Invii.cmbCF.SelectedValue = "RSSMRA80A01H501U"
+
+            Dim Invio As Janus.Windows.GridEX.GridEXRow = Assert.Single(Invii.rptcListaModelli.GetRows)
+            Assert.Equal("10", Invio.Cells(3).Value)
+            Assert.Equal("TIPO FILE NON CORRETTO", Invio.Cells("ERROREINVIO").Value)
+            Assert.Equal("Elaborato EE02: Utente non abilitato", Invio.Cells("RICEVUTAESITO").Value)
+            Dim Dichiarante As Janus.Windows.GridEX.GridEXRow = Assert.Single(Invio.GetChildRows)
+            Assert.Equal("Alfa srl", Dichiarante.Cells("DENOMINAZIONE").Value)
+            Dim Xml() As Janus.Windows.GridEX.GridEXRow = Dichiarante.GetChildRows
+            Assert.Equal({"Fatture emesse", "Fatture ricevute"}, Xml.Select(Function(r) CStr(r.Cells("TIPO").Value)))
+            Assert.Equal({"Errore", ""}, Xml.Select(Function(r) CStr(r.Cells("RICEVUTAESITO").Value)))
+            Assert.Same(Dichiarante, Xml(1).Parent)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RigheIva_NuovoRigoNaturaSceltaEliminaRigo()
+        Using Fattura As New frmFattura
+            Fattura.Show()
+            Fattura.Rigo(False, True, False, 1, "Secondo Semestre", False)
+            Dim Griglia As Janus.Windows.GridEX.GridEX = Fattura.rptcListaCormpo
+            Assert.Equal(1, Griglia.RowCount)
+
+            Comando(Griglia, "Nuovo rigo")
+            Assert.Equal(2, Griglia.RowCount)
+
+            ' The Natura list of the new line, as the user picks in it.
+            Dim Vista As DataGridView = Griglia.Controls.OfType(Of DataGridView).Single
+            Vista.CurrentCell = Vista(Vista.Columns.Cast(Of DataGridViewColumn).Single(Function(c) c.HeaderText = "Natura").Index, 1)
+            Vista.BeginEdit(False)
+            CType(Vista.EditingControl, ComboBox).SelectedItem = "N2 non soggette"
+            Vista.EndEdit()
+            Application.DoEvents()
+            Assert.Equal("N2 non soggette", Griglia.DropDowns("cmbNatura").SelectedItems(0).GetRow.Cells("cmbNatura").Value)
+            Assert.Equal("N2 non soggette", Griglia.GetRow(1).Cells("Natura").Text)
+
+            Griglia.Row = 0
+            Comando(Griglia, "Elimina rigo")
+            Assert.Equal("N2 non soggette", Assert.Single(Griglia.GetRows).Cells("Natura").Value)
+        End Using
+    End Sub
+
+    ''' <summary>Opens the grid's context menu and clicks the item with that text.</summary>
+    Private Sub Comando(ByVal Griglia As Control, ByVal Testo As String)
+        Griglia.ContextMenuStrip.Show(Griglia, Drawing.Point.Empty)
+        Griglia.ContextMenuStrip.Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = Testo).PerformClick()
+        Griglia.ContextMenuStrip.Close()
+    End Sub
+End Class
