@@ -398,19 +398,11 @@ Namespace Janus.Windows.GridEX
     End Class
 
     Public Class DropDownHideEventArgs
-        Inherits EventArgs
-
-        Private ReadOnly mColonna As GridEXColumn
+        Inherits ColumnActionEventArgs
 
         Friend Sub New(ByVal colonna As GridEXColumn)
-            mColonna = colonna
+            MyBase.New(colonna)
         End Sub
-
-        Public ReadOnly Property Column As GridEXColumn
-            Get
-                Return mColonna
-            End Get
-        End Property
     End Class
 
     Public Class ColumnActionEventArgs
