@@ -62,6 +62,7 @@ Module SdI
             New XElement(S + "Body", New XElement(N + (Operazione.Name.LocalName & "Response"),
                 New XElement(N + (Operazione.Name.LocalName & "Result"), New XAttribute(XNamespace.Xmlns + "i", I), Risultato))))
         Dim Dati As Byte() = New UTF8Encoding(False).GetBytes(Busta.ToString(SaveOptions.DisableFormatting))
+        c.Response.KeepAlive = False
         c.Response.ContentType = "text/xml; charset=utf-8"
         c.Response.OutputStream.Write(Dati, 0, Dati.Length)
     End Sub
