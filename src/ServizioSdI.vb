@@ -75,9 +75,9 @@ Public Module basEsiti
         Try
             Dim Risposta As RispostaEsito = ApriServizioSdI(Test).Esito(CStr(IdInvio))
             Dim NomeFileRicevuta As String = "" & Risposta.NomeFileRicevuta
-            If Risposta.FileRicevuta IsNot Nothing AndAlso NomeFileRicevuta <> "" Then
-                File.WriteAllBytes(PathAllegati & "\FileRicevute\" & NomeFileRicevuta, Risposta.FileRicevuta)
-            End If
+            Dim ConRicevuta As Boolean = Risposta.FileRicevuta IsNot Nothing AndAlso NomeFileRicevuta <> ""
+            Dim PathRicevuta As String = PathAllegati & "\FileRicevute\" & NomeFileRicevuta
+            If ConRicevuta Then File.WriteAllBytes(PathRicevuta, Risposta.FileRicevuta)
 
             Dim Cancella As New ADODB.Command With {.ActiveConnection = Base, .CommandText = "DELETE FROM RICEVUTE WHERE IDINVIO=?"}
             Cancella.Parameters.Append(Cancella.CreateParameter("IDINVIO", Value:=CStr(IdInvio)))
@@ -105,9 +105,7 @@ Public Module basEsiti
                     Case "EE02"
                         Testo &= " EE02: Utente non abilitato"
                 End Select
-                If Risposta.FileRicevuta IsNot Nothing AndAlso NomeFileRicevuta <> "" Then
-                    Testo &= vbCrLf & RestituisciEsito(PathAllegati & "\FileRicevute\" & NomeFileRicevuta)
-                End If
+                If ConRicevuta Then Testo &= vbCrLf & RestituisciEsito(PathRicevuta)
                 MsgBox(Testo, MsgBoxStyle.Information, "Controllo:")
             End If
         Catch ex As Exception
