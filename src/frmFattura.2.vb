@@ -32,7 +32,7 @@ Partial Public Class frmFattura
         ' DTE marks issued invoices and DTR received ones. It filters the FILECREATI and
         ' FRONTESPIZIO lookups below.
         Dim TIPO_DOC As String = "DTE"
-        If Acquisti Then
+        If bAcquisti Then
             TIPO_DOC = "DTR"
         End If
 

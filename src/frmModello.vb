@@ -63,10 +63,20 @@ Public Class frmModello
         Rs.Close()
     End Sub
 
+    ''' <summary>
+    ''' Opens the invoice as a window owned by this one, which stays disabled until it closes: frmFattura
+    ''' closes itself where it means to, while ShowDialog would close it on any button with a DialogResult.
+    ''' </summary>
     Private Sub cmdFattura_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdNuova.Click, cmdModifica.Click, rptcListaFatture.MouseDoubleClick
-        ApriFattura(sender IsNot cmdNuova)?.ShowDialog(Me)
-        ' A correction written by the dialog is a new communication.
-        CaricaComunicazioni()
+        Dim Fattura As frmFattura = ApriFattura(sender IsNot cmdNuova)
+        If Fattura Is Nothing Then Exit Sub
+        AddHandler Fattura.FormClosed, Sub()
+                                           Enabled = True
+                                           ' A correction written by the form is a new communication.
+                                           CaricaComunicazioni()
+                                       End Sub
+        Enabled = False
+        Fattura.Show(Me)
     End Sub
 
     ''' <summary>

@@ -57,7 +57,7 @@ Public Class FattureTests
     End Sub
 
     <Fact>
-    Public Sub NuovaFatturaRicevuta_SalvataConLaDataDiRegistrazione()
+    Public Sub NuovaFatturaRicevuta_SalvataConLaDataDiRegistrazioneERiapertaConIlSuoIdInvio()
         Dim Fattura As frmFattura = Apri(1, False)
         Fattura.txtCF_IdFiscaleIVA_IdPaese.Text = "IT"
         Fattura.txtCF_IdFiscaleIVA_IdCodice.Text = "12345678903"
@@ -72,6 +72,12 @@ Public Class FattureTests
         Assert.Equal("A7|2017-11-20", Valore("SELECT Numero || '|' || substr(DataRegistrazione, 1, 10) FROM ACQUISTI_TESTATA WHERE IDCOMUNICAZIONE=2 AND IDTESTATA=1"))
         Assert.Equal(1L, Valore("SELECT COUNT(*) FROM ACQUISTI_CORPO WHERE IDCOMUNICAZIONE=2 AND Imposta=20"))
         Assert.Equal("Rossi Mario", Modello.rptcListaFatture.GetRow(0).Cells("Controparte").Value)
+
+        ' Opened again, it shows the Id Invio of its own communication's DTR file.
+        Base.Execute("INSERT INTO FILECREATI (IDMODELLO, TIPO, IDINVIOSINGOLO) VALUES (2, 'DTR', '901')")
+        Fattura = Apri(1, True)
+        Assert.Equal("901", Fattura.txtIDInvio.Text)
+        Fattura.Dispose()
     End Sub
 
     <Fact>
