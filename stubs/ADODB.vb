@@ -1,7 +1,8 @@
 ' Stand-in for ADODB (Microsoft ActiveX Data Objects), which reached the program's Access database.
 ' Only the members that the program calls; the work is handed to SQLite through Mono.Data.Sqlite.
 ' Access SQL is kept as written: "SELECT TOP n ..." becomes "... LIMIT n", LEN is a SQL function,
-' and a source that is only a (bracketed) table name reads the whole table. Errors are raised as
+' a source that is only a (bracketed) table name reads the whole table, ALTER COLUMN rebuilds the
+' table and an added BIT column is NOT NULL DEFAULT 0. Errors are raised as
 ' COMException with ADO's numbers (-2147217900 for SQL, -2147467259 for a database that cannot be opened).
 Imports System.Runtime.InteropServices
 Imports System.Text.RegularExpressions
@@ -69,9 +70,38 @@ Namespace ADODB
             Db = Nothing
         End Sub
 
+        ''' <summary>
+        ''' Runs the statement. Access's "ALTER TABLE t ALTER COLUMN c type" rebuilds t with c of the new
+        ''' declared type (SQLite has no ALTER COLUMN), and a BIT column added with "ADD COLUMN" is, as a
+        ''' Yes/No column of Access, NOT NULL DEFAULT 0.
+        ''' </summary>
         Public Sub Execute(ByVal CommandText As String)
+            Dim m As Match = Regex.Match(CommandText, "^\s*ALTER\s+TABLE\s+\[?(\w+)\]?\s+ALTER\s+COLUMN\s+\[?(\w+)\]?\s+(.+?)\s*$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            If m.Success Then CommandText = Ricostruzione(m.Groups(1).Value, m.Groups(2).Value, m.Groups(3).Value)
+            CommandText = Regex.Replace(CommandText, "^(\s*ALTER\s+TABLE\s+\S+\s+ADD\s+COLUMN\s+\S+\s+BIT)\s*$", "$1 NOT NULL DEFAULT 0", RegexOptions.IgnoreCase)
             Esegui(Comando(CommandText, Nothing), Function(c) c.ExecuteNonQuery())
         End Sub
+
+        ''' <summary>
+        ''' SQLite's way to change a column's declared type: a new table with the same columns in the same
+        ''' order, that one of the new type, gets the rows; the old table is dropped and the new one renamed.
+        ''' </summary>
+        Private Function Ricostruzione(ByVal Tabella As String, ByVal Colonna As String, ByVal Tipo As String) As String
+            Dim Colonne As New List(Of String)
+            Esegui(Comando("PRAGMA table_info([" & Tabella & "])", Nothing),
+                Function(c)
+                    Using r As SqliteDataReader = c.ExecuteReader()
+                        While r.Read()
+                            Colonne.Add("[" & r("name") & "] " & If(String.Equals(r("name"), Colonna, StringComparison.OrdinalIgnoreCase), Tipo, r("type")) &
+                                        If(CBool(r("notnull")), " NOT NULL", "") & If(IsDBNull(r("dflt_value")), "", " DEFAULT " & r("dflt_value")))
+                        End While
+                    End Using
+                    Return 0
+                End Function)
+            Dim Nuova As String = "[" & Tabella & "__nuova]"
+            Return "BEGIN; CREATE TABLE " & Nuova & " (" & String.Join(", ", Colonne) & "); INSERT INTO " & Nuova & " SELECT * FROM [" & Tabella & "]; " &
+                   "DROP TABLE [" & Tabella & "]; ALTER TABLE " & Nuova & " RENAME TO [" & Tabella & "]; COMMIT;"
+        End Function
 
         ''' <summary>A SQLite command for Access SQL, with the "?" parameters in order.</summary>
         Friend Function Comando(ByVal Sql As String, ByVal Parametri As Parameters) As SqliteCommand
