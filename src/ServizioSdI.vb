@@ -44,6 +44,21 @@ Public Module basEsiti
         Return Fabbrica.CreateChannel()
     End Function
 
+    ''' <summary>
+    ''' Runs a call of the service without the window's SynchronizationContext: Mono's HTTP client
+    ''' sometimes completes a call through it, and the window's thread, blocked in that same call,
+    ''' would wait until the call times out.
+    ''' </summary>
+    Public Function SenzaContesto(Of T)(ByVal Chiamata As Func(Of T)) As T
+        Dim Contesto As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
+        Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
+        Try
+            Return Chiamata()
+        Finally
+            Threading.SynchronizationContext.SetSynchronizationContext(Contesto)
+        End Try
+    End Function
+
     ''' <summary>Returns the receipt's ES code followed by its description, e.g. "ES01 File accettato".</summary>
     Public Function RestituisciEsito(ByVal PathFileRicevuta As String) As String
         Dim Ricevuta As XDocument = XDocument.Load(PathFileRicevuta)
@@ -73,7 +88,7 @@ Public Module basEsiti
     ''' </summary>
     Private Sub ScaricaEsito(ByVal Test As Boolean, ByVal IdInvio As Object, ByVal Messaggio As Boolean)
         Try
-            Dim Risposta As RispostaEsito = ApriServizioSdI(Test).Esito(CStr(IdInvio))
+            Dim Risposta As RispostaEsito = SenzaContesto(Function() ApriServizioSdI(Test).Esito(CStr(IdInvio)))
             Dim NomeFileRicevuta As String = "" & Risposta.NomeFileRicevuta
             Dim ConRicevuta As Boolean = Risposta.FileRicevuta IsNot Nothing AndAlso NomeFileRicevuta <> ""
             Dim PathRicevuta As String = PathAllegati & "\FileRicevute\" & NomeFileRicevuta

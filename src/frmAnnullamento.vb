@@ -79,7 +79,7 @@ Public Class frmAnnullamento
                                          </ns2:DatiFattura>
             Documento.Save(PathFile)
 
-            Dim Risposta As RispostaRiceviFile = ApriServizioSdI(AmbienteDITest).RiceviFile(NomeFile, File.ReadAllBytes(PathFile))
+            Dim Risposta As RispostaRiceviFile = SenzaContesto(Function() ApriServizioSdI(AmbienteDITest).RiceviFile(NomeFile, File.ReadAllBytes(PathFile)))
 
             RS = New ADODB.Recordset
             RS.Open("SELECT * FROM FILECREATI WHERE 1=0", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)

@@ -502,8 +502,8 @@ errore:
 
             For x As Integer = 0 To arrSing.Length - 1
                 RowSingle = arrSing(x)
-                ' The cancel flag is reset for each top row, so an ES03 only affects the top row
-                ' it belongs to.
+                ' The cancel flag and the colour are reset for each top row, so an ES03 only affects
+                ' the top row it belongs to.
                 ChiudiAnnullamento = False
                 Select Case Mid(RowSingle.Cells("RICEVUTA").Value, 1, 4)
                     Case "ES01"
@@ -512,6 +512,8 @@ errore:
                         ColoreTesto = System.Drawing.Color.Orange
                     Case "ES03"
                         ColoreTesto = System.Drawing.Color.Red
+                    Case Else
+                        ColoreTesto = Drawing.Color.Empty
                 End Select
 
                 arrUno = RowSingle.GetChildRows
@@ -846,7 +848,7 @@ errore:
                         System.IO.File.Delete(DESKTOP & "\" & Path.GetFileName(lNomeFileZip))
                     End If
                 End If
-                FileCopy(lNomeFileZip, DESKTOP & "\" & Path.GetFileName(lNomeFileZip))
+                If Not System.IO.File.Exists(DESKTOP & "\" & Path.GetFileName(lNomeFileZip)) Then FileCopy(lNomeFileZip, DESKTOP & "\" & Path.GetFileName(lNomeFileZip))
             End If
         End If
         MsgBox("Creazione file terminata. Cartella destinazione file: " & DESKTOP & "", MsgBoxStyle.Information, Me.Text)

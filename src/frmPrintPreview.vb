@@ -2,21 +2,25 @@ Imports System.Drawing.Printing
 
 ''' <summary>
 ''' Shows the pages of a print document, one under the other, each drawn by the document on an
-''' image of the page's size (landscape pages too).
+''' image of the page's size (landscape pages too), and prints them with Stampa.
 ''' </summary>
 Public Class frmPrintPreview
     Inherits System.Windows.Forms.Form
 
     Private ReadOnly Pagine As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .AutoScroll = True, .FlowDirection = FlowDirection.TopDown, .WrapContents = False, .BackColor = Color.Gray}
+    Private WithEvents cmdStampa As New ToolStripButton("&Stampa")
+    Private Documento As Janus.Windows.GridEX.GridEXPrintDocument
 
     Public Sub New()
         Size = New Size(1000, 750)
         StartPosition = FormStartPosition.CenterParent
         Controls.Add(Pagine)
+        Controls.Add(New ToolStrip(cmdStampa))
     End Sub
 
     Public Overloads Sub Show(ByVal document As Janus.Windows.GridEX.GridEXPrintDocument, ByVal owner As System.Windows.Forms.Form, ByVal title As String)
         Text = title
+        Documento = document
         Dim Disegno As New PagineSuImmagini
         document.PrintController = Disegno
         document.Print()
@@ -24,6 +28,12 @@ Public Class frmPrintPreview
             Pagine.Controls.Add(New PictureBox With {.Image = Pagina, .SizeMode = PictureBoxSizeMode.AutoSize, .Margin = New Padding(10)})
         Next
         Show(owner)
+    End Sub
+
+    ''' <summary>Prints the pages shown on the document's printer, the default one.</summary>
+    Private Sub cmdStampa_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdStampa.Click
+        Documento.PrintController = New StandardPrintController
+        Documento.Print()
     End Sub
 
     ''' <summary>Gives the document one white image a page to draw on.</summary>

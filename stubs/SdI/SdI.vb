@@ -64,6 +64,7 @@ Module SdI
         Dim Dati As Byte() = New UTF8Encoding(False).GetBytes(Busta.ToString(SaveOptions.DisableFormatting))
         c.Response.KeepAlive = False
         c.Response.ContentType = "text/xml; charset=utf-8"
+        c.Response.ContentLength64 = Dati.Length
         c.Response.OutputStream.Write(Dati, 0, Dati.Length)
     End Sub
 

@@ -12,15 +12,23 @@ Public Class GrigliaTests
                                    "INSERT INTO FILECREATI (IDMODELLO, TIPO, IDCODICE, CODICEAZ, Dichiarante_CodiceFiscale, DENOMINAZIONE, NOMEFILEXML, NOMEFILEZIP, PROGRESSIVOINVIO, IDINVIO, IDINVIOSINGOLO, ERROREINVIO, PROGRESSIVOINVIOZIP) VALUES " &
                                    "(1, 'DTE', 'RSSMRA80A01H501U', 'AZ1', 'RSSMRA80A01H501U', 'Alfa srl', 'a1.xml', 'a.zip', 1, '10', '11', 'EI04', 1), " &
                                    "(2, 'DTR', 'RSSMRA80A01H501U', 'AZ1', 'RSSMRA80A01H501U', 'Alfa srl', 'a2.xml', 'a.zip', 2, '10', '12', 'EI04', 1), " &
-                                   "(3, 'DTE', 'VRDLGU70B02F205X', 'AZ2', 'VRDLGU70B02F205X', 'Beta spa', 'b1.xml', 'b.zip', 1, '20', '21', '', 1)",
-                                   "INSERT INTO RICEVUTE (IDINVIO, RICEVUTAESITO, RICEVUTAERRORE) VALUES ('10', 'SF02', 'EE02'), ('11', 'SF03', '')"}
+                                   "(3, 'DTE', 'VRDLGU70B02F205X', 'AZ2', 'VRDLGU70B02F205X', 'Beta spa', 'b1.xml', 'b.zip', 1, '20', '21', '', 1), " &
+                                   "(4, 'DTE', 'RSSMRA80A01H501U', 'AZ1', 'RSSMRA80A01H501U', 'Alfa srl', 'a3.xml', 'c.zip', 3, '30', '31', '', 2), " &
+                                   "(5, 'DTE', 'RSSMRA80A01H501U', 'AZ1', 'RSSMRA80A01H501U', 'Alfa srl', 'a4.xml', 'd.zip', 4, '40', '41', '', 3)",
+                                   "INSERT INTO RICEVUTE (IDINVIO, RICEVUTAESITO, RICEVUTAERRORE, NOMEFILERICEVUTA) VALUES ('10', 'SF02', 'EE02', NULL), ('11', 'SF03', '', NULL), ('30', 'SF02', '', 'r30.xml')"}
             Base.Execute(Sql)
         Next
+        IO.File.WriteAllText(PathAllegati & "\FileRicevute\r30.xml", "<Ricevuta><Esito>ES01</Esito></Ricevuta>")
         Using Invii As New frmGestioneInvii
             Invii.Show()
             Invii.cmbCF.SelectedValue = "RSSMRA80A01H501U"
 
-            Dim Invio As Janus.Windows.GridEX.GridEXRow = Assert.Single(Invii.rptcListaModelli.GetRows)
+            Dim Righe() As Janus.Windows.GridEX.GridEXRow = Invii.rptcListaModelli.GetRows
+            Assert.Equal({"10", "30", "40"}, Righe.Select(Function(r) CStr(r.Cells(3).Value)))
+            ' Each submission has its own receipt's colour: none without a receipt, after a verified one.
+            Assert.Equal(Drawing.Color.Green, Righe(1).Cells(0).FormatStyle.ForeColor)
+            Assert.True(Righe(2).Cells(0).FormatStyle.ForeColor.IsEmpty)
+            Dim Invio As Janus.Windows.GridEX.GridEXRow = Righe(0)
             Assert.Equal("10", Invio.Cells(3).Value)
             Assert.Equal("TIPO FILE NON CORRETTO", Invio.Cells("ERROREINVIO").Value)
             Assert.Equal("Elaborato EE02: Utente non abilitato", Invio.Cells("RICEVUTAESITO").Value)
