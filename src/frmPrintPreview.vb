@@ -8,14 +8,15 @@ Public Class frmPrintPreview
     Inherits System.Windows.Forms.Form
 
     Private ReadOnly Pagine As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .AutoScroll = True, .FlowDirection = FlowDirection.TopDown, .WrapContents = False, .BackColor = Color.Gray}
-    Private WithEvents cmdStampa As New ToolStripButton("&Stampa")
+    Private WithEvents cmdStampa As New Button With {.Text = "&Stampa", .Dock = DockStyle.Top}
     Private Documento As Janus.Windows.GridEX.GridEXPrintDocument
+    Private Immagini As List(Of Bitmap)
 
     Public Sub New()
         Size = New Size(1000, 750)
         StartPosition = FormStartPosition.CenterParent
         Controls.Add(Pagine)
-        Controls.Add(New ToolStrip(cmdStampa))
+        Controls.Add(cmdStampa)
     End Sub
 
     Public Overloads Sub Show(ByVal document As Janus.Windows.GridEX.GridEXPrintDocument, ByVal owner As System.Windows.Forms.Form, ByVal title As String)
@@ -24,16 +25,27 @@ Public Class frmPrintPreview
         Dim Disegno As New PagineSuImmagini
         document.PrintController = Disegno
         document.Print()
-        For Each Pagina As Bitmap In Disegno.Immagini
+        Immagini = Disegno.Immagini
+        For Each Pagina As Bitmap In Immagini
             Pagine.Controls.Add(New PictureBox With {.Image = Pagina, .SizeMode = PictureBoxSizeMode.AutoSize, .Margin = New Padding(10)})
         Next
         Show(owner)
     End Sub
 
-    ''' <summary>Prints the pages shown on the document's printer, the default one.</summary>
+    ''' <summary>
+    ''' Prints the pages shown, as images of the page's size, on the document's printer (the default one):
+    ''' on a printer, Mono draws no text that is laid out in a box, as the document's cells are.
+    ''' </summary>
     Private Sub cmdStampa_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdStampa.Click
-        Documento.PrintController = New StandardPrintController
-        Documento.Print()
+        Dim Pagina As Integer = 0
+        Using Stampa As New PrintDocument With {.DocumentName = Documento.DocumentName, .DefaultPageSettings = Documento.DefaultPageSettings, .PrintController = New StandardPrintController}
+            AddHandler Stampa.PrintPage, Sub(s As Object, ev As PrintPageEventArgs)
+                                             ev.Graphics.DrawImage(Immagini(Pagina), 0, 0, Immagini(Pagina).Width, Immagini(Pagina).Height)
+                                             Pagina += 1
+                                             ev.HasMorePages = Pagina < Immagini.Count
+                                         End Sub
+            Stampa.Print()
+        End Using
     End Sub
 
     ''' <summary>Gives the document one white image a page to draw on.</summary>
