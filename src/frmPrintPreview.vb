@@ -35,12 +35,18 @@ Public Class frmPrintPreview
     ''' <summary>
     ''' Prints the pages shown, as images of the page's size, on the document's printer (the default one):
     ''' on a printer, Mono draws no text that is laid out in a box, as the document's cells are.
+    ''' A landscape page goes turned onto the portrait sheet, as a landscape print lies on paper: on a
+    ''' page flagged landscape, Mono has CUPS turn its pages once more and clip them.
     ''' </summary>
     Private Sub cmdStampa_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdStampa.Click
         Dim Pagina As Integer = 0
-        Using Stampa As New PrintDocument With {.DocumentName = Documento.DocumentName, .DefaultPageSettings = Documento.DefaultPageSettings, .PrintController = New StandardPrintController}
+        Using Stampa As New PrintDocument With {.DocumentName = Documento.DocumentName, .DefaultPageSettings = CType(Documento.DefaultPageSettings.Clone(), PageSettings), .PrintController = New StandardPrintController}
+            Stampa.DefaultPageSettings.Landscape = False
             AddHandler Stampa.PrintPage, Sub(s As Object, ev As PrintPageEventArgs)
-                                             ev.Graphics.DrawImage(Immagini(Pagina), 0, 0, Immagini(Pagina).Width, Immagini(Pagina).Height)
+                                             Using Immagine As New Bitmap(Immagini(Pagina))
+                                                 If Immagine.Width > Immagine.Height Then Immagine.RotateFlip(RotateFlipType.Rotate270FlipNone)
+                                                 ev.Graphics.DrawImage(Immagine, 0, 0, Immagine.Width, Immagine.Height)
+                                             End Using
                                              Pagina += 1
                                              ev.HasMorePages = Pagina < Immagini.Count
                                          End Sub
