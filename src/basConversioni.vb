@@ -207,6 +207,7 @@ Errore:
 
         Try
             Rec.Open("Select TOP 1 * FROM " & NOME & "", Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
+            Rec.Close()
         Catch ex As Exception
             VerificaEsistenzaTabella = False
 

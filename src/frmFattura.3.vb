@@ -118,7 +118,7 @@ Partial Public Class frmFattura
                         If CheckPartitaIVA(txtCF_IdFiscaleIVA_IdCodice.Text, txtCF_IdFiscaleIVA_IdPaese.Text) = False Then
                             If MsgBox("Partita IVA formalmente errato. Continuare?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, "Controllo") = MsgBoxResult.No Then
                                 UiTabFattura.TabPages.Item("UiTabPage0").Selected = True
-                                txtCF_CodiceFiscale.Focus()
+                                txtCF_IdFiscaleIVA_IdCodice.Focus()
                                 Return False
                             Else
                                 Cerrori = True

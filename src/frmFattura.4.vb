@@ -306,7 +306,7 @@ Partial Public Class frmFattura
                 End If
             End If
         Catch ex As Exception
-
+            GestioneERRORE(0, ex.Message, "txtRettifica_Posizione_TextChanged", False)
         End Try
     End Sub
 End Class

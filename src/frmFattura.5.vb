@@ -119,8 +119,9 @@ Partial Public Class frmFattura
                 RS1.Open("SELECT * FROM ACQUISTI_CORPO WHERE IDCOMUNICAZIONE=" & RiferimentoRettifica & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
             End If
             For i As Integer = 0 To 10
-                ' An all-zero slot is skipped; for example 100 + 22 + 22 = 144 is written.
-                If ImponibileImporto(i) + Imposta(i) + Aliquota(i) > 0 Then
+                ' Only an all-zero slot is skipped; a negative amount or tax, as in a credit
+                ' adjustment, is written too.
+                If ImponibileImporto(i) <> 0 Or Imposta(i) <> 0 Or Aliquota(i) <> 0 Then
                     RS1.AddNew()
 
                     RS1.Fields("IDCOMUNICAZIONE").Value = RiferimentoRettifica

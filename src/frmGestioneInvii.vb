@@ -146,7 +146,7 @@ errore:
         Try
             Dim RTTest As New ADODB.Recordset
             Dim newRow As GridEXRow = Nothing
-            ' The hidden ListView is used only as a lookup set of tax codes already given a row.
+            ' The hidden ListView maps each tax code already given a row to that row's index.
             Dim itmListComu As New System.Windows.Forms.ListView
             itmListComu.View = View.Details
             itmListComu.Columns.Add("CodiceFiscale")
@@ -171,6 +171,9 @@ errore:
                     itmFindC1.Text = "§" & RTTest.Fields("Dichiarante_CodiceFiscale").Value & "§"
                     itmFindC1.SubItems.Add(newRow.RowIndex)
                     itmListComu.Items.Add(itmFindC1)
+                Else
+                    ' A tax code met again takes its XML rows under its own row, found by its index.
+                    newRow = RWp.GetChildRows()(CInt(itmFindC1.SubItems(1).Text))
                 End If
 
 
@@ -663,9 +666,10 @@ errore:
                     IDINVIO = lR.Cells("IdInvio").Value
                     DATAORARICEZIONE = lR.Cells("DATAORARICEZIONE").Value
                     IDCOMUNICAZIONE = lR.Cells("IDCOMUNICAZIONE").Value
-                    ' For a top row, the company details are read from its first tax code row.
+                    ' For a top row, the company details are read from its first tax code row, if it
+                    ' has one (a submission without a zip name has none).
                     Dim lRigaList() As GridEXRow = lR.GetChildRows
-                    tmpr = lRigaList(0)
+                    If lRigaList.Length > 0 Then tmpr = lRigaList(0)
                     If Not tmpr Is Nothing Then
                         CODICECF = tmpr.Cells("codiceaz").Value
                         IDENTIFICATIVOSDI = tmpr.Cells("Dichiarante_CodiceFiscale").Value
@@ -821,37 +825,42 @@ errore:
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         Me.Enabled = False
 
-        ' Climbs at most two levels to reach the top row that holds the submission's IDINVIO.
-        If Not lR.Parent Is Nothing Then
-            lrAnnullamento = lR.Parent
-            If Not lrAnnullamento.Parent Is Nothing Then
-                lrAnnullamento = lrAnnullamento.Parent
-            End If
-        End If
-        If lrAnnullamento Is Nothing Then
-            lrAnnullamento = lR
-        End If
-
-        ' Column 3 of the top row is IDINVIO, the same position used by RichiamaModelli.
-        RTFatture.Open("SELECT * FROM FILECREATI WHERE IDINVIO='" & TestoSQL(lrAnnullamento.Cells(3).Value) & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly, -1)
-        If RTFatture.EOF = False Then
-            lNomeFileZip = PathAllegati & "\Filezip\" & RTFatture.Fields("NOMEFILEZIP").Value
-        End If
-        RTFatture.Close() : RTFatture = Nothing
-
-        ' With no record, or no zip on disk, nothing is copied, but the closing message still
-        ' appears.
-        If Len(lNomeFileZip) > 0 Then
-            If System.IO.File.Exists(lNomeFileZip) Then
-                If System.IO.File.Exists(DESKTOP & "\" & Path.GetFileName(lNomeFileZip)) Then
-                    If MsgBox("Il file " & DESKTOP & "\" & Path.GetFileName(lNomeFileZip) & " esiste già, vuoi sovrascriverlo?", MsgBoxStyle.Information + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2) = MsgBoxResult.Yes Then
-                        System.IO.File.Delete(DESKTOP & "\" & Path.GetFileName(lNomeFileZip))
-                    End If
+        Try
+            ' Climbs at most two levels to reach the top row that holds the submission's IDINVIO.
+            If Not lR.Parent Is Nothing Then
+                lrAnnullamento = lR.Parent
+                If Not lrAnnullamento.Parent Is Nothing Then
+                    lrAnnullamento = lrAnnullamento.Parent
                 End If
-                If Not System.IO.File.Exists(DESKTOP & "\" & Path.GetFileName(lNomeFileZip)) Then FileCopy(lNomeFileZip, DESKTOP & "\" & Path.GetFileName(lNomeFileZip))
             End If
-        End If
-        MsgBox("Creazione file terminata. Cartella destinazione file: " & DESKTOP & "", MsgBoxStyle.Information, Me.Text)
+            If lrAnnullamento Is Nothing Then
+                lrAnnullamento = lR
+            End If
+
+            ' Column 3 of the top row is IDINVIO, the same position used by RichiamaModelli.
+            RTFatture.Open("SELECT * FROM FILECREATI WHERE IDINVIO='" & TestoSQL(lrAnnullamento.Cells(3).Value) & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly, -1)
+            If RTFatture.EOF = False Then
+                lNomeFileZip = PathAllegati & "\Filezip\" & RTFatture.Fields("NOMEFILEZIP").Value
+            End If
+            RTFatture.Close() : RTFatture = Nothing
+
+            ' With no record, or no zip on disk, nothing is copied, but the closing message still
+            ' appears.
+            If Len(lNomeFileZip) > 0 Then
+                If System.IO.File.Exists(lNomeFileZip) Then
+                    If System.IO.File.Exists(DESKTOP & "\" & Path.GetFileName(lNomeFileZip)) Then
+                        If MsgBox("Il file " & DESKTOP & "\" & Path.GetFileName(lNomeFileZip) & " esiste già, vuoi sovrascriverlo?", MsgBoxStyle.Information + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2) = MsgBoxResult.Yes Then
+                            System.IO.File.Delete(DESKTOP & "\" & Path.GetFileName(lNomeFileZip))
+                        End If
+                    End If
+                    If Not System.IO.File.Exists(DESKTOP & "\" & Path.GetFileName(lNomeFileZip)) Then FileCopy(lNomeFileZip, DESKTOP & "\" & Path.GetFileName(lNomeFileZip))
+                End If
+            End If
+            MsgBox("Creazione file terminata. Cartella destinazione file: " & DESKTOP & "", MsgBoxStyle.Information, Me.Text)
+        Catch ex As Exception
+            GestioneERRORE(0, ex.Message, "EsportaFilexml", False)
+        End Try
+        ' The form is enabled again after the Try, so it never stays disabled after an error.
         Me.UseWaitCursor = False
         Me.Cursor = System.Windows.Forms.Cursors.Default
         Me.Enabled = True

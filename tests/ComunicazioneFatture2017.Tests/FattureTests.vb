@@ -136,6 +136,8 @@ Public Class FattureTests
         Fattura.txtRettifica_Posizione.Text = "1"
         Assert.True(Fattura.TabPageAnn.TabVisible)
         Assert.Equal("IT01234567897_DF_00001.xml", Fattura.txtRettifica_IdFile.Text)
+        ' The correction takes back part of the taxable line: a negative amount and tax.
+        Riga(Fattura, 2, -50, 22, "")
         ' The closing message is answered as soon as it shows.
         Dim Risposta As New Timer With {.Interval = 200, .Enabled = True}
         AddHandler Risposta.Tick, Sub() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Text = "Controllo:")?.Close()
@@ -145,7 +147,7 @@ Public Class FattureTests
 
         Assert.Equal("DTE|1|900", Valore("SELECT TIPO || '|' || RETTIFICA || '|' || IDINVIOSINGOLO FROM FRONTESPIZIO WHERE IDCOMUNICAZIONE=3"))
         Assert.Equal("1|IT01234567897_DF_00001.xml|1", Valore("SELECT IDTESTATA || '|' || Rettifica_IdFile || '|' || Rettifica_Posizione FROM VENDITE_TESTATA WHERE IDCOMUNICAZIONE=3"))
-        Assert.Equal(2L, Valore("SELECT COUNT(*) FROM VENDITE_CORPO WHERE IDCOMUNICAZIONE=3"))
+        Assert.Equal("3|-11.0", Valore("SELECT COUNT(*) || '|' || min(Imposta) FROM VENDITE_CORPO WHERE IDCOMUNICAZIONE=3"))
         Modello.CaricaComunicazioni()
         Assert.Equal(3, Modello.cmbComunicazione.Items.Count)
     End Sub

@@ -11,6 +11,7 @@ Public Class GrigliaTests
         For Each Sql As String In {"INSERT INTO AZIENDE (CODICEAZ, CFTRASMITTENTE) VALUES ('AZ1', 'RSSMRA80A01H501U'), ('AZ2', 'VRDLGU70B02F205X')",
                                    "INSERT INTO FILECREATI (IDMODELLO, TIPO, IDCODICE, CODICEAZ, Dichiarante_CodiceFiscale, DENOMINAZIONE, NOMEFILEXML, NOMEFILEZIP, PROGRESSIVOINVIO, IDINVIO, IDINVIOSINGOLO, ERROREINVIO, PROGRESSIVOINVIOZIP) VALUES " &
                                    "(1, 'DTE', 'RSSMRA80A01H501U', 'AZ1', 'RSSMRA80A01H501U', 'Alfa srl', 'a1.xml', 'a.zip', 1, '10', '11', 'EI04', 1), " &
+                                   "(6, 'DTE', 'RSSMRA80A01H501U', 'AZ2', 'VRDLGU70B02F205X', 'Beta spa', 'b2.xml', 'a.zip', 5, '10', '14', 'EI04', 1), " &
                                    "(2, 'DTR', 'RSSMRA80A01H501U', 'AZ1', 'RSSMRA80A01H501U', 'Alfa srl', 'a2.xml', 'a.zip', 2, '10', '12', 'EI04', 1), " &
                                    "(3, 'DTE', 'VRDLGU70B02F205X', 'AZ2', 'VRDLGU70B02F205X', 'Beta spa', 'b1.xml', 'b.zip', 1, '20', '21', '', 1), " &
                                    "(4, 'DTE', 'RSSMRA80A01H501U', 'AZ1', 'RSSMRA80A01H501U', 'Alfa srl', 'a3.xml', 'c.zip', 3, '30', '31', '', 2), " &
@@ -32,12 +33,38 @@ Public Class GrigliaTests
             Assert.Equal("10", Invio.Cells(3).Value)
             Assert.Equal("TIPO FILE NON CORRETTO", Invio.Cells("ERROREINVIO").Value)
             Assert.Equal("Elaborato EE02: Utente non abilitato", Invio.Cells("RICEVUTAESITO").Value)
-            Dim Dichiarante As Janus.Windows.GridEX.GridEXRow = Assert.Single(Invio.GetChildRows)
-            Assert.Equal("Alfa srl", Dichiarante.Cells("DENOMINAZIONE").Value)
+            ' The declarants' files come interleaved (Alfa, Beta, Alfa); each stays under its own declarant.
+            Assert.Equal({"Alfa srl", "Beta spa"}, Invio.GetChildRows.Select(Function(r) CStr(r.Cells("DENOMINAZIONE").Value)))
+            Dim Dichiarante As Janus.Windows.GridEX.GridEXRow = Invio.GetChildRows()(0)
             Dim Xml() As Janus.Windows.GridEX.GridEXRow = Dichiarante.GetChildRows
             Assert.Equal({"Fatture emesse", "Fatture ricevute"}, Xml.Select(Function(r) CStr(r.Cells("TIPO").Value)))
             Assert.Equal({"Errore", ""}, Xml.Select(Function(r) CStr(r.Cells("RICEVUTAESITO").Value)))
             Assert.Same(Dichiarante, Xml(1).Parent)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EsportaFilexml_CartellaNonScrivibile_SegnalaLErroreERiabilitaLaFinestra()
+        Base.Execute("INSERT INTO AZIENDE (CODICEAZ, CFTRASMITTENTE) VALUES ('AZ1', 'RSSMRA80A01H501U')")
+        Base.Execute("INSERT INTO FILECREATI (IDMODELLO, TIPO, IDCODICE, Dichiarante_CodiceFiscale, NOMEFILEXML, NOMEFILEZIP, PROGRESSIVOINVIO, IDINVIO, IDINVIOSINGOLO, PROGRESSIVOINVIOZIP) VALUES (1, 'DTE', 'RSSMRA80A01H501U', 'RSSMRA80A01H501U', 'a1.xml', 'a.zip', 1, '10', '11', 1)")
+        IO.File.WriteAllText(PathAllegati & "\Filezip\a.zip", "zip")
+        ' The folder that the dialog offers, and the user confirms, is one that nobody may write to.
+        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", "/sys")
+        Using Invii As New frmGestioneInvii
+            Invii.Show()
+            Invii.rptcListaModelli.Row = 0
+            ' The folder dialog is confirmed, and the error prompt answered Yes (go on), as they show.
+            Dim Risposta As New Timer With {.Interval = 200, .Enabled = True}
+            AddHandler Risposta.Tick, Sub() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Text = "Browse For Folder" OrElse F.Text = "Gestione errore")?.AcceptButton?.PerformClick()
+            Try
+                Invii.EsportaFilexml()
+            Finally
+                Risposta.Dispose()
+                Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Nothing)
+            End Try
+
+            Assert.True(Invii.Enabled)
+            Assert.Contains("EsportaFilexml", IO.File.ReadAllText(PathAllegati & "\TrasmissioneDatiFatture2017.txt"))
         End Using
     End Sub
 
