@@ -116,9 +116,8 @@ Partial Public Class frmFattura
             txtRettifica_Posizione.Value = Rettifica_Posizione
 
 
-            ' Cursor type 1 and lock type 1 are ADODB's keyset cursor and read-only lock. Only the
-            ' first matching row is read.
-            rsFatture.Open("SELECT * FROM FILECREATI WHERE IDMODELLO=" & IDCOMUNICAZIONE & " AND TIPO='" & TIPO_DOC & "'", Base, 1, 1)
+            ' Only the first matching row is read.
+            rsFatture.Open("SELECT * FROM FILECREATI WHERE IDMODELLO=" & IDCOMUNICAZIONE & " AND TIPO='" & TIPO_DOC & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If Not rsFatture.EOF Then
                 If Not IsDBNull(rsFatture.Fields("IDINVIOSINGOLO").Value) Then
                     txtIDInvio.Text = rsFatture.Fields("IDINVIOSINGOLO").Value
@@ -131,7 +130,7 @@ Partial Public Class frmFattura
             ' value stays.
             If Rettifica = True Then
                 rsFatture = New ADODB.Recordset
-                rsFatture.Open("SELECT * FROM FRONTESPIZIO WHERE IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & " AND TIPO='" & TIPO_DOC & "'", Base, 1, 1)
+                rsFatture.Open("SELECT * FROM FRONTESPIZIO WHERE IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & " AND TIPO='" & TIPO_DOC & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
                 If Not rsFatture.EOF Then
                     If Not IsDBNull(rsFatture.Fields("IDINVIOSINGOLO").Value) Then
                         txtIDInvio.Text = rsFatture.Fields("IDINVIOSINGOLO").Value
@@ -287,9 +286,7 @@ ERR_TESTA:
     Private Sub RiempiComboEsigibilita()
         Dim Riga As Janus.Windows.GridEX.GridEXRow
 
-        ' This dropdown is addressed by position here but by key in DropDownHide. Position 1 must
-        ' stay the chargeability dropdown, or the two will refer to different lists.
-        With rptcListaCormpo.DropDowns(1)
+        With rptcListaCormpo.DropDowns("cmdEsigibilitaIVA")
             .ClearItems()
 
             Riga = .AddItem

@@ -220,11 +220,10 @@ Partial Public Class frmFattura
 
             If Len(txtCF_IdFiscaleIVA_IdCodice.Text) > 0 Then
                 ' Match on the VAT code first and fall back to the fiscal code. Ordering by
-                ' IDCOMUNICAZIONE then IDTESTATA descending takes the most recent filing. Cursor
-                ' type 1 and lock type 1 are keyset and read-only in ADO.
-                rec.Open("SELECT TOP 1 * From " & NomeTabella & " WHERE CF_IdFiscaleIVA_IdCodice='" & Replace(txtCF_IdFiscaleIVA_IdCodice.Text, "'", "''") & "' ORDER BY IDCOMUNICAZIONE DESC, IDTESTATA DESC", basModulo.Base, 1, 1)
+                ' IDCOMUNICAZIONE then IDTESTATA descending takes the most recent filing.
+                rec.Open("SELECT TOP 1 * From " & NomeTabella & " WHERE CF_IdFiscaleIVA_IdCodice='" & Replace(txtCF_IdFiscaleIVA_IdCodice.Text, "'", "''") & "' ORDER BY IDCOMUNICAZIONE DESC, IDTESTATA DESC", basModulo.Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
             ElseIf Len(txtCF_CodiceFiscale.Text) > 0 Then
-                rec.Open("SELECT TOP 1 *  From " & NomeTabella & " WHERE CF_CodiceFiscale='" & Replace(txtCF_CodiceFiscale.Text, "'", "''") & "' ORDER BY IDCOMUNICAZIONE DESC, IDTESTATA DESC", basModulo.Base, 1, 1)
+                rec.Open("SELECT TOP 1 *  From " & NomeTabella & " WHERE CF_CodiceFiscale='" & Replace(txtCF_CodiceFiscale.Text, "'", "''") & "' ORDER BY IDCOMUNICAZIONE DESC, IDTESTATA DESC", basModulo.Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
             Else
                 Exit Sub
             End If
@@ -289,9 +288,9 @@ Partial Public Class frmFattura
             ' tab and loads the file name.
             If Len(txtRettifica_Posizione.Text) > 0 Then
                 If txtRettifica_Posizione.Text <> "0" Then
-                    UiTabFattura.TabPages(3).TabVisible = True
+                    TabPageAnn.TabVisible = True
                     Dim rec As New ADODB.Recordset
-                    rec.Open("SELECT * FROM FILECREATI WHERE IDMODELLO=" & IDCOMUNICAZIONE & sTipo, basModulo.Base, 1, 1)
+                    rec.Open("SELECT * FROM FILECREATI WHERE IDMODELLO=" & IDCOMUNICAZIONE & sTipo, basModulo.Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
                     If rec.EOF = False Then
                         If Not IsDBNull(rec.Fields("NOMEFILEXML").Value) Then
                             If Len(rec.Fields("NOMEFILEXML").Value) > 0 Then
