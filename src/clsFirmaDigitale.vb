@@ -49,11 +49,8 @@ Public Class BasicAuthenticationInspector
     Public Function BeforeSendRequest(ByRef messaggio As Message, ByVal channel As IClientChannel) As Object Implements IClientMessageInspector.BeforeSendRequest
         ' An HTTP property already on the message is reused so that headers set elsewhere are
         ' kept. Otherwise a new one is added to carry the header.
-        Dim property_httpRequestMessage = TryCast(messaggio.Properties(HttpRequestMessageProperty.Name), HttpRequestMessageProperty)
-
-        Dim httpReqProp As HttpRequestMessageProperty = Nothing
-        If property_httpRequestMessage IsNot Nothing AndAlso property_httpRequestMessage IsNot Nothing Then
-            httpReqProp = property_httpRequestMessage
+        Dim httpReqProp As HttpRequestMessageProperty = TryCast(messaggio.Properties(HttpRequestMessageProperty.Name), HttpRequestMessageProperty)
+        If httpReqProp IsNot Nothing Then
             httpReqProp.Headers.Add("Authorization", _authorization)
         Else
             httpReqProp = New HttpRequestMessageProperty()

@@ -475,8 +475,7 @@ errore:
                     ColoreTesto = System.Drawing.Color.Red
             End Select
 
-            Dim newStyle As New Janus.Windows.GridEX.GridEXFormatStyle()
-            newStyle = New Janus.Windows.GridEX.GridEXFormatStyle(e.Row.Cells("RICEVUTA").Column.CellStyle)
+            Dim newStyle As New Janus.Windows.GridEX.GridEXFormatStyle(e.Row.Cells("RICEVUTA").Column.CellStyle)
             newStyle.ForeColor = ColoreTesto
             For y As Integer = 0 To e.Row.Cells.Count - 1
                 e.Row.Cells(y).FormatStyle = newStyle
@@ -534,8 +533,7 @@ errore:
                                 ColoreTesto = System.Drawing.Color.Red
                                 ChiudiAnnullamento = True
                         End Select
-                        Dim newStyle As New Janus.Windows.GridEX.GridEXFormatStyle()
-                        newStyle = New Janus.Windows.GridEX.GridEXFormatStyle(RowDue.Cells("RICEVUTA").Column.CellStyle)
+                        Dim newStyle As New Janus.Windows.GridEX.GridEXFormatStyle(RowDue.Cells("RICEVUTA").Column.CellStyle)
                         newStyle.ForeColor = ColoreTesto
                         If Len(RowDue.Cells("RICEVUTA").Value) > 0 Then
                             For y As Integer = 0 To RowDue.Cells.Count - 1
