@@ -1,5 +1,3 @@
-Imports Chilkat
-Imports Chilkat.Global
 Imports System.Text
 Imports System.ServiceModel
 Imports System.ServiceModel.Channels

@@ -1,6 +1,3 @@
-Imports Chilkat
-Imports clsFilexmlFatture
-
 Partial Public Class frmFattura
     Inherits System.Windows.Forms.Form
 

@@ -1,9 +1,7 @@
 Imports System.IO
 Imports ADODB
 Imports System.Security.Cryptography.X509Certificates
-Imports ComunicazioneFatture2017.C1.C1Excel
 Imports System.Xml
-Imports RegistrazioneComunicazioneFatture2017
 Imports Janus.Windows
 Imports Janus.Windows.GridEX
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement
