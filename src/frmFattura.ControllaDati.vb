@@ -211,13 +211,13 @@ Partial Public Class frmFattura
                     datada = "01/04/2017"
                     dataAa = "31/12/2017"
             End Select
-            Dim kl As Boolean = False
+            Dim NelPeriodo As Boolean = False
             If dtpData.Value >= datada Then
                 If dtpData.Value <= dataAa Then
-                    kl = True
+                    NelPeriodo = True
                 End If
             End If
-            If kl = False Then
+            If NelPeriodo = False Then
                 MsgBox("Data documento non compresa nel periodo: " & lblPeriodo.Text, MsgBoxStyle.Exclamation, "Controllo")
                 dtpData.Focus()
                 Return False
@@ -242,13 +242,13 @@ Partial Public Class frmFattura
                 dtpDataReg.Focus()
                 Return False
             End If
-            Dim kl As Boolean = False
+            Dim NelPeriodo As Boolean = False
             If dtpDataReg.Value >= datada Then
                 If dtpDataReg.Value <= dataAa Then
-                    kl = True
+                    NelPeriodo = True
                 End If
             End If
-            If kl = False Then
+            If NelPeriodo = False Then
                 MsgBox("Data registrazione non compresa nel periodo: " & lblPeriodo.Text, MsgBoxStyle.Exclamation, "Controllo")
                 dtpDataReg.Focus()
                 Return False

@@ -29,12 +29,12 @@ Partial Public Class frmFattura
 
             Dim RS1 As New ADODB.Recordset, RS2 As New ADODB.Recordset
             Dim RiferimentoRettifica As Long = TrovaIDContatore()
-            Dim d As String = "DTE"
+            Dim TIPO_DOC As String = "DTE"
             Dim k As Short = 1
             ' Only the purchases flag selects DTR; every other case, including neither flag set,
             ' uses the sales type DTE.
-            If Acquisti = True Then d = "DTR"
-            RS2.Open("SELECT * FROM FRONTESPIZIO WHERE IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & " AND TIPO='" & d & "'", Base, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockReadOnly)
+            If Acquisti = True Then TIPO_DOC = "DTR"
+            RS2.Open("SELECT * FROM FRONTESPIZIO WHERE IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & " AND TIPO='" & TIPO_DOC & "'", Base, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockReadOnly)
             ' This recordset is opened only to add the new cover row, so it needs an updatable
             ' lock, while the source stays read-only.
             RS1.Open("SELECT * FROM FRONTESPIZIO WHERE IDCOMUNICAZIONE=" & RiferimentoRettifica & " AND TIPO='" & "RETTIFICA" & "'", Base, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
@@ -65,7 +65,7 @@ Partial Public Class frmFattura
             RS1 = Nothing
 
             RS1 = New ADODB.Recordset()
-            If d = "DTE" Then
+            If TIPO_DOC = "DTE" Then
                 RS1.Open("SELECT * FROM VENDITE_TESTATA WHERE IDCOMUNICAZIONE=" & RiferimentoRettifica & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
             Else
                 RS1.Open("SELECT * FROM ACQUISTI_TESTATA WHERE IDCOMUNICAZIONE=" & RiferimentoRettifica & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
@@ -105,7 +105,7 @@ Partial Public Class frmFattura
             RS1.Fields("TipoDocumento").Value = TipoDocumento
             RS1.Fields("Data").Value = Data
             RS1.Fields("Numero").Value = Numero
-            If d = "DTR" Then RS1.Fields("DataRegistrazione").Value = DataRegistrazione
+            If TIPO_DOC = "DTR" Then RS1.Fields("DataRegistrazione").Value = DataRegistrazione
             RS1.Fields("Rettifica_IdFile").Value = Rettifica_IdFile
             RS1.Fields("Rettifica_Posizione").Value = Rettifica_Posizione
             RS1.Fields("errori").Value = basModulo.ERRORI
@@ -113,7 +113,7 @@ Partial Public Class frmFattura
             RS1.Close()
             RS1 = Nothing
             RS1 = New ADODB.Recordset()
-            If d = "DTE" Then
+            If TIPO_DOC = "DTE" Then
                 RS1.Open("SELECT * FROM VENDITE_CORPO WHERE IDCOMUNICAZIONE=" & RiferimentoRettifica & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
             Else
                 RS1.Open("SELECT * FROM ACQUISTI_CORPO WHERE IDCOMUNICAZIONE=" & RiferimentoRettifica & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
