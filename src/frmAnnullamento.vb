@@ -12,13 +12,11 @@ Public Class frmAnnullamento
     Private mIdComunicazione As Long
 
     ''' <summary>
-    ''' Shows the submission to cancel. frmGestioneInvii passes the two progressives crosswise: a top
-    ''' row gives PROGRESSIVOINVIOZIP 0 and the zip's progressive as PROGRESSIVOINVIO, an XML row the
-    ''' XML's progressive as PROGRESSIVOINVIOZIP and PROGRESSIVOINVIO 0. CODICECF holds the company
-    ''' code and IDENTIFICATIVOSDI the declarant's fiscal code.
+    ''' Shows the submission to cancel. A top row gives its zip's progressive as PROGRESSIVOINVIOZIP and
+    ''' PROGRESSIVOINVIO 0, an XML row its own progressive as PROGRESSIVOINVIO and PROGRESSIVOINVIOZIP 0.
     ''' </summary>
-    Public Sub RichiamaModelli(ByVal NOMEFILEXML As String, ByVal PROGRESSIVOINVIOZIP As Long, ByVal PROGRESSIVOINVIO As Long, ByVal IDINVIO As String,
-                               ByVal DATAORARICEZIONE As Date, ByVal CODICECF As String, ByVal IDENTIFICATIVOSDI As String, ByVal DATAINVIO As String,
+    Public Sub RichiamaModelli(ByVal NOMEFILEXML As String, ByVal PROGRESSIVOINVIO As Long, ByVal PROGRESSIVOINVIOZIP As Long, ByVal IDINVIO As String,
+                               ByVal DATAORARICEZIONE As Date, ByVal CODICEAZIENDA As String, ByVal DICHIARANTE As String, ByVal DATAINVIO As String,
                                ByVal DENOMINAZIONE As String, ByVal IDCOMUNICAZIONE As Long)
         mProgressivoInvioZip = PROGRESSIVOINVIOZIP
         mProgressivoInvio = PROGRESSIVOINVIO
@@ -26,8 +24,8 @@ Public Class frmAnnullamento
         txtNomeFile.Text = NOMEFILEXML
         txtIdInvio.Text = IDINVIO
         txtDataOraRicezione.Text = DATAORARICEZIONE
-        txtCodiceAz.Text = CODICECF
-        txtDichiarante.Text = IDENTIFICATIVOSDI
+        txtCodiceAz.Text = CODICEAZIENDA
+        txtDichiarante.Text = DICHIARANTE
         txtDataInvio.Text = DATAINVIO
         txtDenominazione.Text = DENOMINAZIONE
     End Sub
@@ -97,8 +95,8 @@ Public Class frmAnnullamento
             RS.Fields("PROGRESSIVOINVIO").Value = Progressivo
             ' CompilaStato finds the cancelled file by these two: the zip's progressive for a whole
             ' submission, the XML's progressive for a single file.
-            RS.Fields("PROGRESSIVOINVIOZIPANNULLATO").Value = mProgressivoInvio
-            RS.Fields("PROGRESSIVOINVIOANNULLATO").Value = mProgressivoInvioZip
+            RS.Fields("PROGRESSIVOINVIOZIPANNULLATO").Value = mProgressivoInvioZip
+            RS.Fields("PROGRESSIVOINVIOANNULLATO").Value = mProgressivoInvio
             If Len(Risposta.Errore) = 0 Then
                 RS.Fields("IDINVIO").Value = Risposta.IdentificativoSdI
                 RS.Fields("DATAORARICEZIONEINVIO").Value = Risposta.DataOraRicezione

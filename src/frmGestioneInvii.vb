@@ -142,7 +142,7 @@ errore:
     ''' </summary>
     Private Sub CompilaFigli(ByVal RWp As GridEXRow, ByVal IDInvio As String, ByVal IDComunicazione As Long)
         Try
-            Dim RTTest As New ADODB.Recordset
+            Dim RTFile As New ADODB.Recordset
             Dim newRow As GridEXRow = Nothing
             ' The hidden ListView maps each tax code already given a row to that row's index.
             Dim itmListComu As New System.Windows.Forms.ListView
@@ -151,22 +151,22 @@ errore:
             itmListComu.Columns.Add("indice")
 
             'carico tutti i files allegati al file zip e ne creo le righe sottostanti
-            RTTest.Open("SELECT * FROM FILECREATI WHERE IDINVIO='" & TestoSQL(IDInvio) & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly, -1)
-            While RTTest.EOF = False
+            RTFile.Open("SELECT * FROM FILECREATI WHERE IDINVIO='" & TestoSQL(IDInvio) & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly, -1)
+            While RTFile.EOF = False
 
                 'creo la riga che raggruppa gli xml di ogni codice fiscale
-                Dim itmFindC1 As System.Windows.Forms.ListViewItem = itmListComu.FindItemWithText("§" & RTTest.Fields("Dichiarante_CodiceFiscale").Value & "§")
+                Dim itmFindC1 As System.Windows.Forms.ListViewItem = itmListComu.FindItemWithText("§" & RTFile.Fields("Dichiarante_CodiceFiscale").Value & "§")
                 If itmFindC1 Is Nothing Then
                     newRow = rptcListaModelli.AddItem(RWp, rptcListaModelli.RootTable.ChildTables(0))
                     newRow.BeginEdit()
-                    newRow.Cells("Dichiarante_CodiceFiscale").Value = RTTest.Fields("Dichiarante_CodiceFiscale").Value
-                    newRow.Cells("DENOMINAZIONE").Value = RTTest.Fields("DENOMINAZIONE").Value
-                    newRow.Cells("DataCreazione").Value = RTTest.Fields("DataCreazione").Value
-                    newRow.Cells("CODICEAZ").Value = RTTest.Fields("CODICEAZ").Value
+                    newRow.Cells("Dichiarante_CodiceFiscale").Value = RTFile.Fields("Dichiarante_CodiceFiscale").Value
+                    newRow.Cells("DENOMINAZIONE").Value = RTFile.Fields("DENOMINAZIONE").Value
+                    newRow.Cells("DataCreazione").Value = RTFile.Fields("DataCreazione").Value
+                    newRow.Cells("CODICEAZ").Value = RTFile.Fields("CODICEAZ").Value
                     newRow.EndEdit()
 
                     itmFindC1 = New System.Windows.Forms.ListViewItem
-                    itmFindC1.Text = "§" & RTTest.Fields("Dichiarante_CodiceFiscale").Value & "§"
+                    itmFindC1.Text = "§" & RTFile.Fields("Dichiarante_CodiceFiscale").Value & "§"
                     itmFindC1.SubItems.Add(newRow.RowIndex)
                     itmListComu.Items.Add(itmFindC1)
                 Else
@@ -176,16 +176,16 @@ errore:
 
 
                 ' Records without a single-send id get no XML row.
-                If Not IsDBNull(RTTest.Fields("IDINVIOSINGOLO").Value) Then
-                    If Len(RTTest.Fields("IDINVIOSINGOLO").Value) > 0 Then
-                        CompilaFigliXML(newRow, IDInvio, RTTest.Fields("NOMEFILEXML").Value, RTTest.Fields("IDINVIOSINGOLO").Value, RTTest.Fields("PROGRESSIVOINVIOZIP").Value, RTTest.Fields("progressivoinvio").Value, RTTest.Fields("annullamento").Value, RTTest.Fields("tipo").Value, RTTest.Fields("IDMODELLO").Value)
+                If Not IsDBNull(RTFile.Fields("IDINVIOSINGOLO").Value) Then
+                    If Len(RTFile.Fields("IDINVIOSINGOLO").Value) > 0 Then
+                        CompilaFigliXML(newRow, IDInvio, RTFile.Fields("NOMEFILEXML").Value, RTFile.Fields("IDINVIOSINGOLO").Value, RTFile.Fields("PROGRESSIVOINVIOZIP").Value, RTFile.Fields("progressivoinvio").Value, RTFile.Fields("annullamento").Value, RTFile.Fields("tipo").Value, RTFile.Fields("IDMODELLO").Value)
                     End If
                 End If
 
-                RTTest.MoveNext()
+                RTFile.MoveNext()
             End While
-            RTTest.Close()
-            RTTest = Nothing
+            RTFile.Close()
+            RTFile = Nothing
 
         Catch ex As Exception
             GestioneERRORE(0, ex.Message, "CompilaFigli", False)
@@ -300,7 +300,7 @@ errore:
             Dim PathFirmati As String = PathAllegati & "\FileRicevute"
             Dim lPathCompletoFileRicevuta As String = ""
             Dim RTE As New ADODB.Recordset
-            Dim RTApperta As New ADODB.Recordset
+            Dim RTAnnullato As New ADODB.Recordset
             ' LEFT JOIN keeps submissions that have no receipt yet; their receipt fields come back
             ' as NULL. IDINVIO exists in both tables, so the FILECREATI copy is aliased IDINV.
             RTE.Open("Select FILECREATI.NOMEFILEFIRMATO, FILECREATI.IDINVIO As IDINV, FILECREATI.DATAORARICEZIONEINVIO As DATARIC, " & _
@@ -405,26 +405,26 @@ errore:
                 If RTE.Fields("ANNULLAMENTO").Value = True Then
                     If Not IsDBNull(RTE.Fields("PROGRESSIVOINVIOZIPANNULLATO").Value) Then
                         If RTE.Fields("PROGRESSIVOINVIOZIPANNULLATO").Value > 0 Then
-                            RTApperta = New ADODB.Recordset
+                            RTAnnullato = New ADODB.Recordset
                             ' The cancelled file is looked up only among records of the sender
                             ' currently selected in cmbCF.
-                            RTApperta.Open("SELECT TOP 1 * FROM FILECREATI WHERE PROGRESSIVOINVIOZIP=" & RTE.Fields("PROGRESSIVOINVIOZIPANNULLATO").Value & " AND IDCODICE='" & TestoSQL(cmbCF.SelectedValue) & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly, -1)
-                            If RTApperta.EOF = False Then
-                                newRow.Cells("ANNULLAMENTO").Value = RTApperta.Fields("NOMEFILEFIRMATO").Value
+                            RTAnnullato.Open("SELECT TOP 1 * FROM FILECREATI WHERE PROGRESSIVOINVIOZIP=" & RTE.Fields("PROGRESSIVOINVIOZIPANNULLATO").Value & " AND IDCODICE='" & TestoSQL(cmbCF.SelectedValue) & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly, -1)
+                            If RTAnnullato.EOF = False Then
+                                newRow.Cells("ANNULLAMENTO").Value = RTAnnullato.Fields("NOMEFILEFIRMATO").Value
                             End If
-                            RTApperta.Close()
-                            RTApperta = Nothing
+                            RTAnnullato.Close()
+                            RTAnnullato = Nothing
                         End If
                     End If
                     If Not IsDBNull(RTE.Fields("PROGRESSIVOINVIOANNULLATO").Value) Then
                         If RTE.Fields("PROGRESSIVOINVIOANNULLATO").Value > 0 Then
-                            RTApperta = New ADODB.Recordset
-                            RTApperta.Open("SELECT TOP 1 * FROM FILECREATI WHERE PROGRESSIVOINVIO=" & RTE.Fields("PROGRESSIVOINVIOANNULLATO").Value & " AND IDCODICE='" & TestoSQL(cmbCF.SelectedValue) & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly, -1)
-                            If RTApperta.EOF = False Then
-                                newRow.Cells("ANNULLAMENTO").Value = RTApperta.Fields("NOMEFILEXML").Value
+                            RTAnnullato = New ADODB.Recordset
+                            RTAnnullato.Open("SELECT TOP 1 * FROM FILECREATI WHERE PROGRESSIVOINVIO=" & RTE.Fields("PROGRESSIVOINVIOANNULLATO").Value & " AND IDCODICE='" & TestoSQL(cmbCF.SelectedValue) & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly, -1)
+                            If RTAnnullato.EOF = False Then
+                                newRow.Cells("ANNULLAMENTO").Value = RTAnnullato.Fields("NOMEFILEXML").Value
                             End If
-                            RTApperta.Close()
-                            RTApperta = Nothing
+                            RTAnnullato.Close()
+                            RTAnnullato = Nothing
                         End If
                     End If
                 End If
@@ -624,8 +624,8 @@ errore:
                 Dim PROGRESSIVOINVIO As Long
                 Dim IDINVIO As String
                 Dim DATAORARICEZIONE As Date
-                Dim CODICECF As String = ""
-                Dim IDENTIFICATIVOSDI As String = ""
+                Dim CODICEAZIENDA As String = ""
+                Dim DICHIARANTE As String = ""
                 Dim DATAINVIO As String = ""
                 Dim DENOMINAZIONE As String = ""
                 Dim IDCOMUNICAZIONE As Long
@@ -641,8 +641,8 @@ errore:
                 ' an XML row; otherwise the clicked row is a top row.
                 Dim tmpr As GridEXRow = lR.Parent
                 If Not tmpr Is Nothing Then
-                    CODICECF = tmpr.Cells("codiceaz").Value
-                    IDENTIFICATIVOSDI = tmpr.Cells("Dichiarante_CodiceFiscale").Value
+                    CODICEAZIENDA = tmpr.Cells("codiceaz").Value
+                    DICHIARANTE = tmpr.Cells("Dichiarante_CodiceFiscale").Value
                     DATAINVIO = tmpr.Cells("DataCreazione").Value
                     DENOMINAZIONE = tmpr.Cells("Denominazione").Value
                     tmpr = tmpr.Parent
@@ -650,15 +650,15 @@ errore:
 
                 If Not tmpr Is Nothing Then
                     NOMEFILEXML = lR.Cells("NOMEFILEXML").Value
-                    PROGRESSIVOINVIOZIP = lR.Cells("ProgressivoInvio").Value
-                    PROGRESSIVOINVIO = 0
+                    PROGRESSIVOINVIO = lR.Cells("ProgressivoInvio").Value
+                    PROGRESSIVOINVIOZIP = 0
                     IDINVIO = lR.Cells("IdInvio").Value
                     DATAORARICEZIONE = tmpr.Cells("DATAORARICEZIONE").Value
                     IDCOMUNICAZIONE = tmpr.Cells("IDCOMUNICAZIONE").Value
                 Else
                     NOMEFILEXML = lR.Cells("NOMEFILEFIRMATO").Value
-                    PROGRESSIVOINVIOZIP = 0
-                    PROGRESSIVOINVIO = lR.Cells("ProgressivoInvioZIP").Value
+                    PROGRESSIVOINVIO = 0
+                    PROGRESSIVOINVIOZIP = lR.Cells("ProgressivoInvioZIP").Value
                     IDINVIO = lR.Cells("IdInvio").Value
                     DATAORARICEZIONE = lR.Cells("DATAORARICEZIONE").Value
                     IDCOMUNICAZIONE = lR.Cells("IDCOMUNICAZIONE").Value
@@ -667,15 +667,15 @@ errore:
                     Dim lRigaList() As GridEXRow = lR.GetChildRows
                     If lRigaList.Length > 0 Then tmpr = lRigaList(0)
                     If Not tmpr Is Nothing Then
-                        CODICECF = tmpr.Cells("codiceaz").Value
-                        IDENTIFICATIVOSDI = tmpr.Cells("Dichiarante_CodiceFiscale").Value
+                        CODICEAZIENDA = tmpr.Cells("codiceaz").Value
+                        DICHIARANTE = tmpr.Cells("Dichiarante_CodiceFiscale").Value
                         DATAINVIO = tmpr.Cells("DataCreazione").Value
                         DENOMINAZIONE = tmpr.Cells("Denominazione").Value
                     End If
                 End If
                 frmAn.lblCF.Text = cmbCF.SelectedValue
-                frmAn.RichiamaModelli(NOMEFILEXML, PROGRESSIVOINVIOZIP, PROGRESSIVOINVIO, IDINVIO, _
-                                      DATAORARICEZIONE, CODICECF, IDENTIFICATIVOSDI, DATAINVIO, _
+                frmAn.RichiamaModelli(NOMEFILEXML, PROGRESSIVOINVIO, PROGRESSIVOINVIOZIP, IDINVIO, _
+                                      DATAORARICEZIONE, CODICEAZIENDA, DICHIARANTE, DATAINVIO, _
                                       DENOMINAZIONE, IDCOMUNICAZIONE)
                 frmAn.ShowDialog(Me)
                 ' The grid is rebuilt after the dialog closes so any cancellation it created is
@@ -798,7 +798,7 @@ errore:
     Public Sub EsportaFilexml()
         Dim lR As GridEXRow = rptcListaModelli.GetRow
 
-        Dim lrAnnullamento As GridEXRow = Nothing
+        Dim lrInvio As GridEXRow = Nothing
         Dim lNomeFileZip As String = ""
         Dim RTFatture As New ADODB.Recordset
 
@@ -807,14 +807,14 @@ errore:
             Exit Sub
         End If
 
-        Dim DESKTOP As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.DesktopDirectory)
+        Dim CartellaDestinazione As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.DesktopDirectory)
 
         Dim fd As New System.Windows.Forms.FolderBrowserDialog
-        fd.SelectedPath = DESKTOP
+        fd.SelectedPath = CartellaDestinazione
         If fd.ShowDialog = Windows.Forms.DialogResult.Cancel Then
             Exit Sub
         End If
-        DESKTOP = fd.SelectedPath
+        CartellaDestinazione = fd.SelectedPath
 
 
         Me.UseWaitCursor = True
@@ -824,17 +824,17 @@ errore:
         Try
             ' Climbs at most two levels to reach the top row that holds the submission's IDINVIO.
             If Not lR.Parent Is Nothing Then
-                lrAnnullamento = lR.Parent
-                If Not lrAnnullamento.Parent Is Nothing Then
-                    lrAnnullamento = lrAnnullamento.Parent
+                lrInvio = lR.Parent
+                If Not lrInvio.Parent Is Nothing Then
+                    lrInvio = lrInvio.Parent
                 End If
             End If
-            If lrAnnullamento Is Nothing Then
-                lrAnnullamento = lR
+            If lrInvio Is Nothing Then
+                lrInvio = lR
             End If
 
             ' Column 3 of the top row is IDINVIO, the same position used by RichiamaModelli.
-            RTFatture.Open("SELECT * FROM FILECREATI WHERE IDINVIO='" & TestoSQL(lrAnnullamento.Cells(3).Value) & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly, -1)
+            RTFatture.Open("SELECT * FROM FILECREATI WHERE IDINVIO='" & TestoSQL(lrInvio.Cells(3).Value) & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly, -1)
             If RTFatture.EOF = False Then
                 lNomeFileZip = PathAllegati & "\Filezip\" & RTFatture.Fields("NOMEFILEZIP").Value
             End If
@@ -844,15 +844,15 @@ errore:
             ' appears.
             If Len(lNomeFileZip) > 0 Then
                 If System.IO.File.Exists(lNomeFileZip) Then
-                    If System.IO.File.Exists(DESKTOP & "\" & Path.GetFileName(lNomeFileZip)) Then
-                        If MsgBox("Il file " & DESKTOP & "\" & Path.GetFileName(lNomeFileZip) & " esiste già, vuoi sovrascriverlo?", MsgBoxStyle.Information + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2) = MsgBoxResult.Yes Then
-                            System.IO.File.Delete(DESKTOP & "\" & Path.GetFileName(lNomeFileZip))
+                    If System.IO.File.Exists(CartellaDestinazione & "\" & Path.GetFileName(lNomeFileZip)) Then
+                        If MsgBox("Il file " & CartellaDestinazione & "\" & Path.GetFileName(lNomeFileZip) & " esiste già, vuoi sovrascriverlo?", MsgBoxStyle.Information + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2) = MsgBoxResult.Yes Then
+                            System.IO.File.Delete(CartellaDestinazione & "\" & Path.GetFileName(lNomeFileZip))
                         End If
                     End If
-                    If Not System.IO.File.Exists(DESKTOP & "\" & Path.GetFileName(lNomeFileZip)) Then FileCopy(lNomeFileZip, DESKTOP & "\" & Path.GetFileName(lNomeFileZip))
+                    If Not System.IO.File.Exists(CartellaDestinazione & "\" & Path.GetFileName(lNomeFileZip)) Then FileCopy(lNomeFileZip, CartellaDestinazione & "\" & Path.GetFileName(lNomeFileZip))
                 End If
             End If
-            MsgBox("Creazione file terminata. Cartella destinazione file: " & DESKTOP & "", MsgBoxStyle.Information, Me.Text)
+            MsgBox("Creazione file terminata. Cartella destinazione file: " & CartellaDestinazione & "", MsgBoxStyle.Information, Me.Text)
         Catch ex As Exception
             GestioneERRORE(0, ex.Message, "EsportaFilexml", False)
         End Try

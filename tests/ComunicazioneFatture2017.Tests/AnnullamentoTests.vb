@@ -22,10 +22,10 @@ Public Class AnnullamentoTests
     End Sub
 
     ''' <summary>Sends the cancellation past the confirmation, as frmGestioneInvii opens it; returns the FILECREATI row written.</summary>
-    Private Function Annulla(ByVal NomeFile As String, ByVal ProgressivoInvioZip As Long, ByVal ProgressivoInvio As Long, ByVal IdInvio As String) As String
+    Private Function Annulla(ByVal NomeFile As String, ByVal ProgressivoInvio As Long, ByVal ProgressivoInvioZip As Long, ByVal IdInvio As String) As String
         Using Form As New frmAnnullamento
             Form.lblCF.Text = "01234567890"
-            Form.RichiamaModelli(NomeFile, ProgressivoInvioZip, ProgressivoInvio, IdInvio, Now, "AZ1", "RSSMRA80A01H501U", "01/03/2017", "Ditta Srl", 7)
+            Form.RichiamaModelli(NomeFile, ProgressivoInvio, ProgressivoInvioZip, IdInvio, Now, "AZ1", "RSSMRA80A01H501U", "01/03/2017", "Ditta Srl", 7)
             Assert.StartsWith("Annullamento inviato", Form.InviaAnnullamento())
         End Using
         Return Valore("SELECT IDMODELLO || ' ' || ANNULLAMENTO || ' ' || IDCODICE || ' ' || CODICEAZ || ' ' || Dichiarante_CodiceFiscale || ' ' || NOMEFILEFIRMATO || ' ' || " &
