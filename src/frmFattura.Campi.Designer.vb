@@ -49,7 +49,7 @@ Partial Class frmFattura
     Friend WithEvents Label21 As System.Windows.Forms.Label
     Friend WithEvents Label22 As System.Windows.Forms.Label
     Friend WithEvents txtCF_RappresentanteFiscale_Denominazione As Janus.Windows.GridEX.EditControls.EditBox
-    Friend WithEvents cmdNuovo As Janus.Windows.EditControls.UIGroupBox
+    Friend WithEvents grpDocumento As Janus.Windows.EditControls.UIGroupBox
     Friend WithEvents cmbTipoDocumento As Janus.Windows.EditControls.UIComboBox
     Friend WithEvents Label26 As System.Windows.Forms.Label
     Friend WithEvents Label10 As System.Windows.Forms.Label

@@ -64,7 +64,7 @@ Partial Class frmFattura
         Me.Label10 = New System.Windows.Forms.Label()
         Me.Label8 = New System.Windows.Forms.Label()
         Me.txtRettifica_IdFile = New Janus.Windows.GridEX.EditControls.EditBox()
-        Me.cmdNuovo = New Janus.Windows.EditControls.UIGroupBox()
+        Me.grpDocumento = New Janus.Windows.EditControls.UIGroupBox()
         Me.dtpDataReg = New Janus.Windows.CalendarCombo.CalendarCombo()
         Me.dtpData = New Janus.Windows.CalendarCombo.CalendarCombo()
         Me.lblDataRegistrazione = New System.Windows.Forms.Label()
@@ -87,7 +87,7 @@ Partial Class frmFattura
         Me.LeftRebar1 = New Janus.Windows.UI.CommandBars.UIRebar()
         Me.RightRebar1 = New Janus.Windows.UI.CommandBars.UIRebar()
         Me.TopRebar1 = New Janus.Windows.UI.CommandBars.UIRebar()
-        Me.JanusSuperTipGreigliaScadenze = New Janus.Windows.Common.JanusSuperTip(Me.components)
+        Me.JanusSuperTipRigheFatture = New Janus.Windows.Common.JanusSuperTip(Me.components)
         Me.cmdRettifica = New Janus.Windows.EditControls.UIButton()
         Me.Label23 = New System.Windows.Forms.Label()
         Me.txtIDInvio = New Janus.Windows.GridEX.EditControls.EditBox()
@@ -97,8 +97,8 @@ Partial Class frmFattura
         Me.UiTabPage1.SuspendLayout()
         Me.UiTabPage2.SuspendLayout()
         Me.TabPageAnn.SuspendLayout()
-        CType(Me.cmdNuovo, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.cmdNuovo.SuspendLayout()
+        CType(Me.grpDocumento, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.grpDocumento.SuspendLayout()
         CType(Me.rptcListaCormpo, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.uiCommandManagerStandard, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.UiContextMenuRigheFatture, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -695,26 +695,26 @@ Partial Class frmFattura
         Me.txtRettifica_IdFile.TabIndex = 1
         Me.txtRettifica_IdFile.VisualStyle = Janus.Windows.GridEX.VisualStyle.Office2007
         '
-        'cmdNuovo
+        'grpDocumento
         '
-        Me.cmdNuovo.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+        Me.grpDocumento.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cmdNuovo.Controls.Add(Me.dtpDataReg)
-        Me.cmdNuovo.Controls.Add(Me.dtpData)
-        Me.cmdNuovo.Controls.Add(Me.lblDataRegistrazione)
-        Me.cmdNuovo.Controls.Add(Me.rptcListaCormpo)
-        Me.cmdNuovo.Controls.Add(Me.Label6)
-        Me.cmdNuovo.Controls.Add(Me.txtNumero)
-        Me.cmdNuovo.Controls.Add(Me.Label4)
-        Me.cmdNuovo.Controls.Add(Me.cmbTipoDocumento)
-        Me.cmdNuovo.Controls.Add(Me.Label26)
-        Me.cmdNuovo.Location = New System.Drawing.Point(3, 249)
-        Me.cmdNuovo.Name = "cmdNuovo"
-        Me.cmdNuovo.Size = New System.Drawing.Size(619, 176)
-        Me.cmdNuovo.TabIndex = 0
-        Me.cmdNuovo.Text = "Documento"
-        Me.cmdNuovo.VisualStyle = Janus.Windows.UI.Dock.PanelVisualStyle.Office2007
+        Me.grpDocumento.Controls.Add(Me.dtpDataReg)
+        Me.grpDocumento.Controls.Add(Me.dtpData)
+        Me.grpDocumento.Controls.Add(Me.lblDataRegistrazione)
+        Me.grpDocumento.Controls.Add(Me.rptcListaCormpo)
+        Me.grpDocumento.Controls.Add(Me.Label6)
+        Me.grpDocumento.Controls.Add(Me.txtNumero)
+        Me.grpDocumento.Controls.Add(Me.Label4)
+        Me.grpDocumento.Controls.Add(Me.cmbTipoDocumento)
+        Me.grpDocumento.Controls.Add(Me.Label26)
+        Me.grpDocumento.Location = New System.Drawing.Point(3, 249)
+        Me.grpDocumento.Name = "grpDocumento"
+        Me.grpDocumento.Size = New System.Drawing.Size(619, 176)
+        Me.grpDocumento.TabIndex = 0
+        Me.grpDocumento.Text = "Documento"
+        Me.grpDocumento.VisualStyle = Janus.Windows.UI.Dock.PanelVisualStyle.Office2007
         '
         'dtpDataReg
         '
@@ -769,7 +769,7 @@ Partial Class frmFattura
         SuperTipSettings1.ImageListProvider = Nothing
         SuperTipSettings1.Text = "- Doppio click per inserire una nuova riga" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "- Tasto destro del mouse per menu Elimina/Inseri" & _
             "sci"
-        Me.JanusSuperTipGreigliaScadenze.SetSuperTip(Me.rptcListaCormpo, SuperTipSettings1)
+        Me.JanusSuperTipRigheFatture.SetSuperTip(Me.rptcListaCormpo, SuperTipSettings1)
         Me.rptcListaCormpo.TabIndex = 8
         Me.rptcListaCormpo.TotalRow = Janus.Windows.GridEX.InheritableBoolean.[True]
         Me.rptcListaCormpo.TotalRowPosition = Janus.Windows.GridEX.TotalRowPosition.BottomFixed
@@ -932,11 +932,11 @@ Partial Class frmFattura
         Me.TopRebar1.Name = "TopRebar1"
         Me.TopRebar1.Size = New System.Drawing.Size(630, 0)
         '
-        'JanusSuperTipGreigliaScadenze
+        'JanusSuperTipRigheFatture
         '
-        Me.JanusSuperTipGreigliaScadenze.AutoPopDelay = 10000
-        Me.JanusSuperTipGreigliaScadenze.BodyWidth = 300
-        Me.JanusSuperTipGreigliaScadenze.ImageList = Nothing
+        Me.JanusSuperTipRigheFatture.AutoPopDelay = 10000
+        Me.JanusSuperTipRigheFatture.BodyWidth = 300
+        Me.JanusSuperTipRigheFatture.ImageList = Nothing
         '
         'cmdRettifica
         '
@@ -980,7 +980,7 @@ Partial Class frmFattura
         Me.ClientSize = New System.Drawing.Size(630, 474)
         Me.Controls.Add(Me.cmdCancel)
         Me.Controls.Add(Me.cmdOK)
-        Me.Controls.Add(Me.cmdNuovo)
+        Me.Controls.Add(Me.grpDocumento)
         Me.Controls.Add(Me.UiTabFattura)
         Me.Controls.Add(Me.TopRebar1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
@@ -1000,9 +1000,9 @@ Partial Class frmFattura
         Me.UiTabPage2.PerformLayout()
         Me.TabPageAnn.ResumeLayout(False)
         Me.TabPageAnn.PerformLayout()
-        CType(Me.cmdNuovo, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.cmdNuovo.ResumeLayout(False)
-        Me.cmdNuovo.PerformLayout()
+        CType(Me.grpDocumento, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpDocumento.ResumeLayout(False)
+        Me.grpDocumento.PerformLayout()
         CType(Me.rptcListaCormpo, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.uiCommandManagerStandard, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.UiContextMenuRigheFatture, System.ComponentModel.ISupportInitialize).EndInit()

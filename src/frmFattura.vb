@@ -36,7 +36,7 @@ Partial Public Class frmFattura
     Friend WithEvents smallImageListStandard As System.Windows.Forms.ImageList
     Friend WithEvents LeftRebar1 As Janus.Windows.UI.CommandBars.UIRebar
     Friend WithEvents RightRebar1 As Janus.Windows.UI.CommandBars.UIRebar
-    Friend WithEvents JanusSuperTipGreigliaScadenze As Janus.Windows.Common.JanusSuperTip
+    Friend WithEvents JanusSuperTipRigheFatture As Janus.Windows.Common.JanusSuperTip
     Friend WithEvents cmdInserisci As Janus.Windows.UI.CommandBars.UICommand
     Friend WithEvents cmdInserisci1 As Janus.Windows.UI.CommandBars.UICommand
     Friend WithEvents lblDataRegistrazione As System.Windows.Forms.Label
