@@ -825,6 +825,19 @@ Namespace Janus.Windows.GridEX
             End If
         End Sub
 
+        ' Mono's drop-down editing control tells the grid of no pick, which its DataGridView then writes only
+        ' when another line is clicked: the pick is written here, while its line is the current row.
+        Private Sub Vista_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) Handles Vista.EditingControlShowing
+            If Not TypeOf e.Control Is ComboBox Then Return
+            RemoveHandler CType(e.Control, ComboBox).SelectedIndexChanged, AddressOf Scelta
+            AddHandler CType(e.Control, ComboBox).SelectedIndexChanged, AddressOf Scelta
+        End Sub
+
+        Private Sub Scelta(ByVal sender As Object, ByVal e As EventArgs)
+            Dim Combo As ComboBox = CType(sender, ComboBox)
+            If Vista.IsCurrentCellInEditMode AndAlso Combo.SelectedIndex >= 0 AndAlso Not Equals(Combo.SelectedItem, Vista.CurrentCell.Value) Then Vista.CommitEdit(DataGridViewDataErrorContexts.Commit)
+        End Sub
+
         Private Sub Vista_CellValidating(ByVal sender As Object, ByVal e As DataGridViewCellValidatingEventArgs) Handles Vista.CellValidating
             If Vista.IsCurrentCellInEditMode AndAlso e.ColumnIndex > 0 AndAlso mColonne(e.ColumnIndex - 1).Tipo = TipoColonna.Number Then
                 Dim Testo As String = Convert.ToString(e.FormattedValue)

@@ -83,11 +83,15 @@ Public Class GrigliaTests
             Dim Vista As DataGridView = Griglia.Controls.OfType(Of DataGridView).Single
             Vista.CurrentCell = Vista(Vista.Columns.Cast(Of DataGridViewColumn).Single(Function(c) c.HeaderText = "Natura").Index, 1)
             Vista.BeginEdit(False)
+            Dim Natura1 As Object = Griglia.GetRow(0).Cells("Natura").Value
             CType(Vista.EditingControl, ComboBox).SelectedItem = "N2 non soggette"
-            Vista.EndEdit()
+            Application.DoEvents()
+            ' Then a click on a cell of line 1: the pick stays in line 2 alone.
+            Vista.CurrentCell = Vista(Vista.Columns.Cast(Of DataGridViewColumn).Single(Function(c) c.HeaderText = "Imponibile").Index, 0)
             Application.DoEvents()
             Assert.Equal("N2 non soggette", Griglia.DropDowns("cmbNatura").SelectedItems(0).GetRow.Cells("cmbNatura").Value)
             Assert.Equal("N2 non soggette", Griglia.GetRow(1).Cells("Natura").Text)
+            Assert.Equal(Natura1, Griglia.GetRow(0).Cells("Natura").Value)
 
             Griglia.Row = 0
             Comando(Griglia, "Elimina rigo")
